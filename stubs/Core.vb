@@ -1,5 +1,5 @@
 ' Stand-in for Office's shared types (Microsoft.Office.Core) that the parts name: the enums
-' here; the command bars join in Office.CommandBars.vb.
+' here; the command bars are in CommandBars.vb.
 Namespace Microsoft.Office.Core
 
     Public Enum MsoTriState

@@ -4,7 +4,7 @@ namespace VsMacroHierarchyLib
     {
     }
 
-    internal interface _dispVSHostExtender_Event
+    public interface _dispVSHostExtender_Event
     {
     }
 

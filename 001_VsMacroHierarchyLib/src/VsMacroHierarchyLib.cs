@@ -218,6 +218,41 @@ namespace VsMacroHierarchyLib
     }
     
     /// <summary>
+    /// The environment's event interface, the one that _dispEnvironmentEvents_EventProvider finds
+    /// the connection point of; it declares no events of its own.
+    /// </summary>
+    [System.Runtime.InteropServices.GuidAttribute("4B59725D-5FC6-4137-8B04-6B93FD2717E0")]
+    [System.Runtime.InteropServices.InterfaceTypeAttribute(System.Runtime.InteropServices.ComInterfaceType.InterfaceIsIDispatch)]
+    [System.Runtime.InteropServices.TypeLibTypeAttribute(System.Runtime.InteropServices.TypeLibTypeFlags.FHidden)]
+    [System.Runtime.InteropServices.ComImportAttribute()]
+    public interface _dispEnvironmentEvents
+    {
+    }
+    
+    /// <summary>
+    /// The host extender's event interface, named in VSHostExtenderClass's ComSourceInterfaces; it
+    /// declares no events of its own.
+    /// </summary>
+    [System.Runtime.InteropServices.GuidAttribute("524DE1F8-4A2B-44B4-809F-C9ABBDAD4462")]
+    [System.Runtime.InteropServices.InterfaceTypeAttribute(System.Runtime.InteropServices.ComInterfaceType.InterfaceIsIDispatch)]
+    [System.Runtime.InteropServices.TypeLibTypeAttribute(System.Runtime.InteropServices.TypeLibTypeFlags.FHidden)]
+    [System.Runtime.InteropServices.ComImportAttribute()]
+    public interface _dispVSHostExtender
+    {
+    }
+    
+    /// <summary>
+    /// The coclass interface: it joins _VSHostExtender and the event interface, so that
+    /// "new VSHostExtender()" creates a VSHostExtenderClass.
+    /// </summary>
+    [System.Runtime.InteropServices.GuidAttribute("61831A8D-1DD6-459B-8EA6-F5021F05C1F0")]
+    [System.Runtime.InteropServices.CoClassAttribute(typeof(VSHostExtenderClass))]
+    [System.Runtime.InteropServices.ComImportAttribute()]
+    public interface VSHostExtender : _VSHostExtender, _dispVSHostExtender_Event
+    {
+    }
+    
+    /// <summary>
     /// Each value is a dispatch ID of IProjectProps; renumbering one here without the server breaks
     /// calls that use it.
     /// </summary>

@@ -19,6 +19,46 @@ Public Class Form1
         AddHandler Load, AddressOf Form1_Load
     End Sub
 
+    ''' <summary>
+    ''' Attaches to the running Word and takes its selection as myRange; a copy of it, eRange, goes
+    ''' after a new last paragraph, where the sort reads from.
+    ''' </summary>
+    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim i As Integer
+
+        Try
+            wordApp = GetObject(, "word.application")
+            wordDoc = wordApp.ActiveDocument
+        Catch ex As Exception
+            MsgBox("No Active MS Word Document", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
+            End
+        End Try
+
+        myRange = wordApp.Selection.Range
+
+        If myRange.Paragraphs.Count < 2 OrElse (myRange.Tables.Count > 0 AndAlso myRange.Rows.Count < 2) Then
+            MsgBox("Please select some text to sort", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
+            End
+        End If
+
+        myRange.Copy()
+        wordDoc.Range(Missing.Value, Missing.Value).InsertParagraphAfter()
+        eRange = wordDoc.Range(Missing.Value, Missing.Value).Paragraphs.Last.Range
+        eRange.Paste()
+
+        LCollation = New LaoCollation
+
+        If myRange.Tables.Count > 0 Then
+            For i = 1 To myRange.Columns.Count
+                ComboBox1.Items.Add("Column " & i)
+            Next
+            ComboBox1.SelectedIndex = 0
+        End If
+
+        RadioButton1.Checked = True
+        RadioAscending.Checked = True
+    End Sub
+
     Private Sub Form1_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' Runs on every close, including the one after a sort, so eRange is deleted in both the
         ' paragraph case and the table case.
@@ -46,7 +86,7 @@ Public Class Form1
                 ' sortOrder values are used directly as 1-based Word item indices into eRange.
                 sortOrder = LCollation.Sort(theSentences, LaoCollation.SortType.Combinational)
             Else
-                sortOrder = LCollation.Sort(theSentences, LaoCollation.SortType.Alphabet)
+                sortOrder = LCollation.Sort(theSentences, LaoCollation.SortType.Alphabetical)
             End If
 
             If Me.RadioAscending.Checked = True Then
@@ -77,7 +117,7 @@ Public Class Form1
             If Me.RadioButton1.Checked = True Then
                 sortOrder = LCollation.Sort(theRows, LaoCollation.SortType.Combinational)
             Else
-                sortOrder = LCollation.Sort(theRows, LaoCollation.SortType.Alphabet)
+                sortOrder = LCollation.Sort(theRows, LaoCollation.SortType.Alphabetical)
             End If
 
             If Me.RadioAscending.Checked = True Then

@@ -1,13 +1,13 @@
 Public Class Form1
     'Declare an instance of your line breaking component
-    Dim linebreak As LaoLineBreakingAss.Line_Break
+    Dim linebreak As Spell_Checker.Line_Break
     Dim wordApp As Microsoft.Office.Interop.Word.Application
     Dim wordDoc As Microsoft.Office.Interop.Word.Document
     Dim cancel As Boolean
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'Initializing your line breaking component
-        linebreak = New LaoLineBreakingAss.Line_Break()
+        linebreak = New Spell_Checker.Line_Break()
 
         Try
             ' This attaches to a running Word instance. Without one, or without an open document,
@@ -182,6 +182,15 @@ Public Class Form1
             End If
         Next
 
+    End Sub
+
+    ''' <summary>
+    ''' Line-breaks the text of a shape that holds text, as linewrap does for a range.
+    ''' </summary>
+    Private Sub GetShapeINRange(ByVal shp As Microsoft.Office.Interop.Word.Shape)
+        If shp.TextFrame.HasText Then
+            linewrap(shp.TextFrame.TextRange)
+        End If
     End Sub
     'wraps Header/Footer with line breaking
     Private Sub wrapHeaderFooter()

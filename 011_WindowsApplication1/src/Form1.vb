@@ -2,11 +2,11 @@ Public Class Form1
     Dim ppApp As Microsoft.Office.Interop.PowerPoint.Application
     Dim ppPres As Microsoft.Office.Interop.PowerPoint.Presentation
 
-    Private linebreak As LaoLineBreakingAss.Line_Break
+    Private linebreak As Spell_Checker.Line_Break
     Private terminator As Boolean = False
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        linebreak = New LaoLineBreakingAss.Line_Break
+        linebreak = New Spell_Checker.Line_Break
         Dim pshape As Microsoft.Office.Interop.PowerPoint.Shape
         Dim i, j As Integer
 

@@ -14,7 +14,7 @@ Public Class Segmentation
 
         form = f
         LB = New Line_Break
-        Dim strTemp() As String = System.IO.File.ReadAllLines("./SpellChkData/wordlist.txt")
+        Dim strTemp() As String = System.IO.File.ReadAllLines("./SpellChkData/Wordlist.txt")
         wordlist.AddRange(strTemp)
 
     End Sub

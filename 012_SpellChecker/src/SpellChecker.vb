@@ -16,7 +16,7 @@ Public Class SpellChecker
         Dim sc As String() = System.IO.File.ReadAllLines("./SpellChkData/Wordlist.txt")
         wordlist.AddRange(sc)
         readGram()
-        bfs = New FileStream("./SpellChkData/wbigrams.Bin", FileMode.Open, FileAccess.Read)
+        bfs = New FileStream("./SpellChkData/wbigrams.bin", FileMode.Open, FileAccess.Read)
         wg = New BinaryReader(bfs)
         ufs = New FileStream("./SpellChkData/wugram.bin", FileMode.Open, FileAccess.Read)
         uwg = New BinaryReader(ufs)
@@ -190,8 +190,8 @@ Public Class SpellChecker
     End Sub
     '' stores grams in compact format
     Private Sub storeGrams()
-        Dim ugfs As New BinaryWriter(New FileStream("./SpellChkData/UGlist.bin", FileMode.Create, FileAccess.Write))
-        Dim ugs As New BinaryWriter(New FileStream("./SpellChkData/WUgram.bin", FileMode.Create, FileAccess.Write))
+        Dim ugfs As New BinaryWriter(New FileStream("./SpellChkData/uglist.bin", FileMode.Create, FileAccess.Write))
+        Dim ugs As New BinaryWriter(New FileStream("./SpellChkData/wugram.bin", FileMode.Create, FileAccess.Write))
         Dim offset As Integer
         offset = 0
         For i As Integer = 0 To unigram.Length - 1
@@ -209,7 +209,7 @@ Public Class SpellChecker
 
         Dim bg As New FileStream("./SpellChkData/BGlist.bin", FileMode.Create, FileAccess.Write)
         Dim f As New BinaryWriter(bg)
-        Dim fs As New FileStream("./SpellChkData/Wbigrams.bin", FileMode.Create, FileAccess.Write)
+        Dim fs As New FileStream("./SpellChkData/wbigrams.bin", FileMode.Create, FileAccess.Write)
         Dim bs As New BinaryWriter(fs)
         offset = 0
         For i As Integer = 0 To unigram.Length - 1
@@ -269,7 +269,7 @@ Public Class SpellChecker
     End Sub
 End Class
 
-Public Structure uniGramList
+Public Structure BiGramList
     Public offset As Integer
     Public count As Integer
 End Structure

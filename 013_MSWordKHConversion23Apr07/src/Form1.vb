@@ -85,6 +85,7 @@ Public Class Form1
                 varWApp.Documents.Open(txtFileName.Text.Trim)
                 varWApp.Visible = True
                 varDoc = varWApp.ActiveDocument
+                objWord = New KhmerPhrase(varDoc)
             End If
             btnProcess.Enabled = False
             btnBrowse.Enabled = False

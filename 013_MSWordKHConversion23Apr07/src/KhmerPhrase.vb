@@ -109,10 +109,10 @@ Partial Public Class KhmerPhrase
     Public Sub GetKhmerPhrase(ByVal Rng As Microsoft.Office.Interop.Word.Range, _
                               ByVal PType As PhraseType, _
                               Optional ByVal OrgType As String = "")
+        Dim Str As StStringRange
         Try
             Dim MyRange As Microsoft.Office.Interop.Word.Range
             Dim TRng As Range
-            Dim Str As StStringRange
             Dim [cStr] As StStringRange
             Dim frindex As Integer
             Dim fnIndex As Integer
@@ -442,12 +442,12 @@ Partial Public Class KhmerPhrase
                     If HSFontList.ContainsKey(Shape.TextEffect.FontName) Then
                         varPhraseText = Shape.TextEffect.Text
                         varPhraseFontName = Shape.TextEffect.FontName
+                        varFontGroup = HSFontList.Item(Shape.TextEffect.FontName).group
                         RaiseEvent PhraseChange()
                         If Trim(varReplaceText) <> "" Then
                             Shape.TextEffect.Text = varReplaceText
                             Shape.TextEffect.FontSize = Shape.TextEffect.FontSize * HSFontList.Item(Shape.TextEffect.FontName).sizefactor
                             Shape.TextEffect.FontName = HSFontList.Item(Shape.TextEffect.FontName).name
-                            varFontGroup = HSFontList.Item(Shape.TextEffect.FontName).group
                         End If
                     End If
                 End If
@@ -523,6 +523,7 @@ Partial Public Class KhmerPhrase
                                     If HSFontList.ContainsKey(Hyper.Range.Font.Name) Then
                                         varPhraseText = Hyper.TextToDisplay
                                         varPhraseFontName = Hyper.Range.Font.Name
+                                        varFontGroup = HSFontList.Item(varPhraseFontName).group
                                         RaiseEvent PhraseChange()
                                         If varReplaceText <> Nothing Then
                                             hyperRange = Hyper.Range
@@ -539,7 +540,6 @@ Partial Public Class KhmerPhrase
                                             Hyper.Range.Font.Name = HSFontList.Item(fontname).name
                                             Hyper.Range.Font.NameAscii = HSFontList.Item(fontname).name
                                             Hyper.Range.Font.NameBi = HSFontList.Item(fontname).name
-                                            varFontGroup = HSFontList.Item(fontname).group
                                         End If
                                     End If
                                 End If

@@ -1,5 +1,5 @@
 ' Test helper: starts a tool's own entry point, then plays the user's part on the first form it
-' shows. Usage: Driver.exe Tool.exe [Control.Property=value | !Handler | close] ...
+' shows. Usage: Driver.exe Tool.exe [Control.Property=value | field.Member.Method() | !Handler | close] ...
 ' Each message box is printed as "MSG: text" and closed with OK.
 Imports System.Reflection
 
@@ -41,15 +41,31 @@ Module Driver
                 mainForm.Close()
             ElseIf s.StartsWith("!") Then
                 mainForm.GetType().GetMethod(s.Substring(1), BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).Invoke(mainForm, New Object() {mainForm, EventArgs.Empty})
+            ElseIf s.EndsWith("()") Then
+                Dim path As String = s.Substring(0, s.Length - 2)
+                Dim target As Object = Resolve(path.Substring(0, path.LastIndexOf("."c)))
+                target.GetType().GetMethod(path.Substring(path.LastIndexOf("."c) + 1), Type.EmptyTypes).Invoke(target, Nothing)
             Else
-                Dim name As String = s.Substring(0, s.IndexOf("."c))
-                Dim prop As String = s.Substring(name.Length + 1, s.IndexOf("="c) - name.Length - 1)
-                Dim target As Object = mainForm.Controls.Find(name, True)(0)
-                Dim p As PropertyInfo = target.GetType().GetProperty(prop)
+                Dim path As String = s.Substring(0, s.IndexOf("="c))
+                Dim target As Object = Resolve(path.Substring(0, path.LastIndexOf("."c)))
+                Dim p As PropertyInfo = target.GetType().GetProperty(path.Substring(path.LastIndexOf("."c) + 1))
                 p.SetValue(target, Convert.ChangeType(s.Substring(s.IndexOf("="c) + 1), p.PropertyType), Nothing)
             End If
         Next
     End Sub
+
+    ''' <summary>A control of the main form by name, or a field of the form, then the members named after dots.</summary>
+    Private Function Resolve(ByVal path As String) As Object
+        Dim names As String() = path.Split("."c)
+        Dim found As Control() = mainForm.Controls.Find(names(0), True)
+        Dim target As Object = If(found.Length > 0, found(0), Nothing)
+        For i As Integer = If(target Is Nothing, 0, 1) To names.Length - 1
+            Dim t As Object = If(target, mainForm)
+            Dim f As FieldInfo = t.GetType().GetField(names(i), BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic)
+            target = If(f IsNot Nothing, f.GetValue(t), t.GetType().GetProperty(names(i)).GetValue(t, Nothing))
+        Next
+        Return target
+    End Function
 
     ''' <summary>The text that Mono's message box form draws itself (a private field).</summary>
     Private Function MessageText(ByVal f As Form) As String

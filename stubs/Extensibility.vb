@@ -1,0 +1,21 @@
+' Stand-in for the add-in interface (Extensibility): what an Office host calls on an add-in as it
+' loads it, starts up, shuts down and unloads it.
+Namespace Extensibility
+
+    Public Enum ext_ConnectMode
+        ext_cm_Startup = 1
+    End Enum
+
+    Public Enum ext_DisconnectMode
+        ext_dm_HostShutdown = 0
+    End Enum
+
+    Public Interface IDTExtensibility2
+        Sub OnConnection(ByVal Application As Object, ByVal ConnectMode As ext_ConnectMode, ByVal AddInInst As Object, ByRef custom As System.Array)
+        Sub OnDisconnection(ByVal RemoveMode As ext_DisconnectMode, ByRef custom As System.Array)
+        Sub OnAddInsUpdate(ByRef custom As System.Array)
+        Sub OnStartupComplete(ByRef custom As System.Array)
+        Sub OnBeginShutdown(ByRef custom As System.Array)
+    End Interface
+
+End Namespace

@@ -1,0 +1,56 @@
+Imports System.Reflection
+Imports Microsoft.Office.Interop
+
+Public Class DictionaryTests
+
+    ''' <summary>
+    ''' The dictionary's form, loaded as Form1_Load does on a running Excel whose selected cell
+    ''' holds ສະບາຍດີ; Dictionary\Lao.mdb is read from the test folder.
+    ''' </summary>
+    Private Shared Function LoadedForm() As Lao_Dictionary.Form1
+        Environment.CurrentDirectory = ToolRun.Folder
+        Dim app As New Excel.Application
+        app.Workbooks.Open(ToolRun.CopySample("excel-dictionary.txt"))
+        Dim form As New Lao_Dictionary.Form1
+        Invoke(form, "Form1_Load")
+        Return form
+    End Function
+
+    ''' <summary>Types the word in the box and presses the button; returns the translation shown.</summary>
+    Private Shared Function Translate(ByVal form As Lao_Dictionary.Form1, ByVal word As String) As String
+        Control(form, "SB").Text = word
+        Invoke(form, "GoB_Click")
+        Return Shown(form)
+    End Function
+
+    Private Shared Function Shown(ByVal form As Lao_Dictionary.Form1) As String
+        Return Control(form, "transText").Text.Replace(vbCr, "")
+    End Function
+
+    Private Shared Function Control(ByVal form As Form, ByVal name As String) As Control
+        Return CType(GetType(Lao_Dictionary.Form1).GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form), Control)
+    End Function
+
+    Private Shared Sub Invoke(ByVal form As Form, ByVal handler As String)
+        GetType(Lao_Dictionary.Form1).GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form, {form, EventArgs.Empty})
+    End Sub
+
+    Private Const Line As String = "----------------------------------" & vbLf
+
+    <Fact>
+    Public Sub TranslatesLaoAndEnglishWords()
+        Using form As Lao_Dictionary.Form1 = LoadedForm()
+            Assert.Equal("1. hello" & vbLf & "Type: interjection" & vbLf & "Pronunciation: sa-baai-dii" & vbLf & Line, Shown(form))
+            Assert.Equal("1. good" & vbLf & "Type: adjective" & vbLf & Line & "2. well" & vbLf & "Pronunciation: dii" & vbLf & Line, Translate(form, "ດີ"))
+            Assert.Equal("1. ເຮືອນ" & vbLf & Line, Translate(form, " House "))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SaysWhenAWordHasNoEntry()
+        Using form As Lao_Dictionary.Form1 = LoadedForm()
+            Assert.Equal("Could not find", Translate(form, "book"))
+        End Using
+    End Sub
+
+End Class

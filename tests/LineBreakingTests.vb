@@ -1,0 +1,25 @@
+Imports System.IO
+Imports Spell_Checker
+
+Public Class LineBreakingTests
+
+    Private Shared ReadOnly z As String = ChrW(&H200B)
+
+    <Fact>
+    Public Sub SeparatesLaoSyllablesAndLeavesALatinWord()
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        Assert.Equal("ພວກ" & z & "ເຮົາ" & z & "ຮຽນ" & z & " Word " & z & "ລາວ", New Line_Break().lineBreaking("ພວກເຮົາຮຽນ Word ລາວ"))
+    End Sub
+
+    <Fact>
+    Public Sub BreaksEveryParagraphOfTheDocument()
+        Dim doc As String = ToolRun.CopySample("LineBreak.doc")
+        ToolRun.Run("LineBreakingWORD.exe", "WORD_DOCUMENT", doc, "!bCancel_Click")
+        ' The last segment broken stays selected.
+        Assert.Equal(New String() {
+            "{Phetsarath OT:12}ພວກ" & z & "ເຮົາ" & z & "ຮຽນ" & z & "ພາ" & z & "ສາ" & z & "ລາວ ແລະ Word «ທີ່" & z & "ໂຮງ" & z & "ຮຽນ»",
+            "ປະ" & z & "ເທດ" & z & "ລາວ" & z & "ງາມ" & z & "ຫຼາຍ"},
+            File.ReadAllLines(doc))
+    End Sub
+
+End Class
