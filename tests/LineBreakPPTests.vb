@@ -5,7 +5,7 @@ Public Class LineBreakPPTests
     <Fact>
     Public Sub BreaksLaoTextOfSlidesAndMaster()
         Dim doc As String = ToolRun.CopySample("LaoText.ppt")
-        Dim output As String = ToolRun.Run("LineBreakPP.exe", "POWERPOINT_PRESENTATION", doc, "?Button1.Text=OK", "!Button1_Click")
+        ToolRun.Run("LineBreakPP.exe", "POWERPOINT_PRESENTATION", doc, "!Button1_Click")
         Dim z As String = ChrW(&H200B)
         Assert.Equal(New String() {
             "# master", "{Phetsarath OT:20}ສະ" & z & "ບາຍ" & z & "ດີ",

@@ -37,9 +37,9 @@ Friend Module ToolRun
         If variable IsNot Nothing Then psi.EnvironmentVariables(variable) = document
         Using p As Process = Process.Start(psi)
             Dim errors = p.StandardError.ReadToEndAsync()
-            Dim output As String = p.StandardOutput.ReadToEnd()
+            Dim output = p.StandardOutput.ReadToEndAsync()
             If Not p.WaitForExit(120000) Then p.Kill()
-            Return output & errors.Result
+            Return output.Result & errors.Result
         End Using
     End Function
 

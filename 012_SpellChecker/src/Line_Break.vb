@@ -14,7 +14,7 @@ Public Class Line_Break
     Sub New()
         Try
             If Me.loadMapping() = 0 Then
-                MsgBox("File linebreakalgo.txt does not exist")
+                MsgBox("File linebreakingalgo.txt does not exist")
             End If
 
         Catch ex As Exception
@@ -145,7 +145,7 @@ Public Class Line_Break
 
         ' A relative path resolves against the process's current directory, not the assembly's
         ' folder.
-        fn = "./SpellChkData/linebreakalgo.txt"
+        fn = ".\SpellChkData\linebreakalgo.txt"
         If System.IO.File.Exists(fn) = True Then
             Dim fs As New IO.FileStream(fn, IO.FileMode.Open, IO.FileAccess.Read)
             ' The tables must exist before the reads below store into them.

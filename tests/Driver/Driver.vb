@@ -30,6 +30,8 @@ Module Driver
         If started OrElse Application.OpenForms.Count = 0 Then Return
         mainForm = Application.OpenForms(0)
         If Not mainForm.Visible Then Return
+        ' Mono shows the form while its Load runs; wait until Load is over (Shown raised).
+        If Not CBool(GetType(Form).GetField("shown_raised", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(mainForm)) Then Return
         started = True
         ' Run after this tick returns, so that the timer goes on closing message boxes meanwhile.
         mainForm.BeginInvoke(New MethodInvoker(AddressOf RunSteps))
