@@ -414,9 +414,10 @@ Partial Public Class KhmerPhrase
     End Sub
 
     ''' <summary>
-    ''' WordArt-style inline shapes are matched by the first character of their TextEffect text.
+    ''' WordArt-style inline shapes, and floating WordArt shapes (GetShapeINRange), are matched by
+    ''' the first character of their TextEffect text.
     ''' </summary>
-    Public Sub GetInLShapeINRange(ByVal Shape As Microsoft.Office.Interop.Word.InlineShape, ByVal PType As KhmerPhrase.PhraseType)
+    Public Sub GetInLShapeINRange(ByVal Shape As Object, ByVal PType As KhmerPhrase.PhraseType)
         ' Any statement that fails is skipped and the next one runs. A failed AscW leaves intshape
         ' at 0, which counts as fewer than 4 digits.
         On Error Resume Next
