@@ -40,14 +40,14 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public ReadOnly Property ActiveSheet As Worksheet
             Get
-                Return ActiveWorkbook.ActiveSheet
+                Return ActiveWorkbook?.ActiveSheet
             End Get
         End Property
 
-        ''' <summary>The selected cells of the active worksheet.</summary>
+        ''' <summary>The selected cells of the active worksheet; Nothing when no workbook is open.</summary>
         Public ReadOnly Property Selection As Range
             Get
-                Return ActiveSheet.Selected
+                Return ActiveSheet?.Selected
             End Get
         End Property
 

@@ -36,18 +36,21 @@ Friend Module StandInApplications
         Running(progId) = app
     End Sub
 
-    ''' <summary>The running application for the ProgId; started on its variable's document where that is set.</summary>
+    ''' <summary>
+    ''' The running application for the ProgId, where its variable is set: started on the document
+    ''' that the variable names, or with nothing open where it is empty. Unset: not running.
+    ''' </summary>
     Friend Function Find(ByVal progId As String) As Object
         If progId Is Nothing Then Return Nothing
         If Running.ContainsKey(progId) Then Return Running(progId)
         If Not Variables.ContainsKey(progId) Then Return Nothing
         Dim path As String = Environment.GetEnvironmentVariable(Variables(progId))
-        If String.IsNullOrEmpty(path) Then Return Nothing
+        If path Is Nothing Then Return Nothing
         Dim appType As Type = GetType(StandInApplications).Assembly.GetTypes().First(
             Function(t) t.GetCustomAttributes(GetType(Runtime.InteropServices.ProgIdAttribute), False).Cast(Of Runtime.InteropServices.ProgIdAttribute)().Any(
                 Function(a) String.Equals(a.Value, progId, StringComparison.OrdinalIgnoreCase)))
         Dim app As IStandInApplication = CType(Activator.CreateInstance(appType), IStandInApplication)
-        app.OpenFile(path)
+        If path <> "" Then app.OpenFile(path)
         Return app
     End Function
 

@@ -5,12 +5,12 @@ Public Class DictionaryTests
 
     ''' <summary>
     ''' The dictionary's form, loaded as Form1_Load does on a running Excel whose selected cell
-    ''' holds ສະບາຍດີ; Dictionary\Lao.mdb is read from the test folder.
+    ''' holds ສະບາຍດີ (Nothing: no workbook open); Dictionary\Lao.mdb is read from the test folder.
     ''' </summary>
-    Private Shared Function LoadedForm() As Lao_Dictionary.Form1
+    Private Shared Function LoadedForm(Optional ByVal workbook As String = "excel-dictionary.txt") As Lao_Dictionary.Form1
         Environment.CurrentDirectory = ToolRun.Folder
         Dim app As New Excel.Application
-        app.Workbooks.Open(ToolRun.CopySample("excel-dictionary.txt"))
+        If workbook IsNot Nothing Then app.Workbooks.Open(ToolRun.CopySample(workbook))
         Dim form As New Lao_Dictionary.Form1
         Invoke(form, "Form1_Load")
         Return form
@@ -43,6 +43,14 @@ Public Class DictionaryTests
             Assert.Equal("1. hello" & vbLf & "Type: interjection" & vbLf & "Pronunciation: sa-baai-dii" & vbLf & Line, Shown(form))
             Assert.Equal("1. good" & vbLf & "Type: adjective" & vbLf & Line & "2. well" & vbLf & "Pronunciation: dii" & vbLf & Line, Translate(form, "ດີ"))
             Assert.Equal("1. ເຮືອນ" & vbLf & Line, Translate(form, " House "))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StartsEmptyWhenExcelHasNoWorkbookOpen()
+        Using form As Lao_Dictionary.Form1 = LoadedForm(Nothing)
+            Assert.Equal("", Control(form, "SB").Text & Shown(form))
+            Assert.Equal("1. ເຮືອນ" & vbLf & Line, Translate(form, "house"))
         End Using
     End Sub
 

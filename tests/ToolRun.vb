@@ -3,6 +3,10 @@
 Imports System.IO
 Imports System.Text
 
+' The in-process tests share the stand-ins' running applications and the current directory, so
+' the test classes run one after another.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Friend Module ToolRun
 
     ''' <summary>The test's output folder, which holds every built tool with its data, as the install folder does.</summary>
@@ -19,8 +23,9 @@ Friend Module ToolRun
     End Function
 
     ''' <summary>
-    ''' Runs tool (an .exe in Folder) with variable naming document (Nothing: no application
-    ''' running), doing steps on its main form; returns what it printed, message boxes included.
+    ''' Runs tool (an .exe in Folder) with variable naming document ("": running with nothing open;
+    ''' Nothing: no application running), doing steps on its main form; returns what it printed,
+    ''' message boxes included.
     ''' </summary>
     Friend Function Run(ByVal tool As String, ByVal variable As String, ByVal document As String, ByVal ParamArray steps() As String) As String
         Dim args As New StringBuilder("Driver.exe " & Quote(tool))

@@ -7,13 +7,27 @@ Public Class WordConversionTests
         Dim source As String = ToolRun.CopySample("LegacyFonts.doc")
         Dim original As String = File.ReadAllText(source)
         Assert.Contains("MSG: OK Conversion process is completed", ToolRun.Run("wordConversion.exe", "WORD_DOCUMENT", source, "!btnProcess_Click"))
-        ' Lao Classic is group 1 (size x1), Lao Keyboard group 2 (size x1.2); each word is a phrase,
-        ' so the space between two Lao Classic words keeps its font. Arial and Times New Roman stay.
-        Assert.Equal(New String() {
-            "{Arial:14}Lao language: {Phetsarath OT:16}ພາສາ{Lao Classic:16} {Phetsarath OT:16}ລາວ",
-            "{Phetsarath OT:12}ສະບາຍດີ{Arial:10} means hello",
-            "{Times New Roman:12}Latin text only«»"},
-            File.ReadAllLines(Path.Combine(Path.GetDirectoryName(source), "LegacyFonts(Unicode).doc")))
+        Assert.Equal(Converted, File.ReadAllLines(Path.Combine(Path.GetDirectoryName(source), "LegacyFonts(Unicode).doc")))
+        Assert.Equal(original, File.ReadAllText(source))
+    End Sub
+
+    ''' <summary>
+    ''' LegacyFonts.doc converted: Lao Classic is group 1 (size x1), Lao Keyboard group 2 (size x1.2);
+    ''' each word is a phrase, so the space between two Lao Classic words keeps its font. Arial and
+    ''' Times New Roman stay.
+    ''' </summary>
+    Private Shared ReadOnly Converted As String() = {
+        "{Arial:14}Lao language: {Phetsarath OT:16}ພາສາ{Lao Classic:16} {Phetsarath OT:16}ລາວ",
+        "{Phetsarath OT:12}ສະບາຍດີ{Arial:10} means hello",
+        "{Times New Roman:12}Latin text only«»"}
+
+    ''' <summary>Word runs with nothing open: the user browses for the file, which is opened in a new Word.</summary>
+    <Fact>
+    Public Sub ConvertsABrowsedFileWhenWordHasNothingOpen()
+        Dim source As String = ToolRun.CopySample("LegacyFonts.doc")
+        Dim original As String = File.ReadAllText(source)
+        Assert.Contains("MSG: OK Conversion process is completed", ToolRun.Run("wordConversion.exe", "WORD_DOCUMENT", "", "txtFileName.Text=" & source, "!btnProcess_Click"))
+        Assert.Equal(Converted, File.ReadAllLines(Path.Combine(Path.GetDirectoryName(source), "LegacyFonts(Unicode).doc")))
         Assert.Equal(original, File.ReadAllText(source))
     End Sub
 
