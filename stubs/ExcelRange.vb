@@ -155,7 +155,7 @@ Namespace Microsoft.Office.Interop.Excel
             For r As Integer = Top To Bottom
                 Dim row As New List(Of List(Of StyledChar))
                 For c As Integer = Left To Right
-                    row.Add(Sheet.Cell(r, c).Select(Function(ch) New StyledChar(ch.Ch, ch.FontName, ch.FontSize)).ToList())
+                    row.Add(Sheet.Cell(r, c).Select(Function(ch) ch.Copy()).ToList())
                 Next
                 clipboard.Add(row)
             Next
@@ -168,7 +168,7 @@ Namespace Microsoft.Office.Interop.Excel
                 For c As Integer = 0 To clipboard(r).Count - 1
                     Dim target As List(Of StyledChar) = Sheet.Cell(Top + r, Left + c)
                     target.Clear()
-                    target.AddRange(clipboard(r)(c).Select(Function(ch) New StyledChar(ch.Ch, ch.FontName, ch.FontSize)))
+                    target.AddRange(clipboard(r)(c).Select(Function(ch) ch.Copy()))
                 Next
             Next
             Sheet.Book.Changed = True

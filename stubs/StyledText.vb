@@ -14,6 +14,11 @@ Friend Class StyledChar
         Me.FontName = fontName
         Me.FontSize = fontSize
     End Sub
+
+    ''' <summary>A new character with the same font, as a clipboard holds it.</summary>
+    Public Function Copy() As StyledChar
+        Return New StyledChar(Ch, FontName, FontSize)
+    End Function
 End Class
 
 ''' <summary>Reads and writes the font tokens; the current font carries on from one call to the next.</summary>

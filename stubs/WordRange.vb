@@ -68,12 +68,12 @@ Namespace Microsoft.Office.Interop.Word
         End Sub
 
         Public Sub Copy()
-            Clipboard = Story.Chars.GetRange(rStart, rEnd - rStart).Select(Function(c) New StyledChar(c.Ch, c.FontName, c.FontSize)).ToList()
+            Clipboard = Story.Chars.GetRange(rStart, rEnd - rStart).Select(Function(c) c.Copy()).ToList()
         End Sub
 
         ''' <summary>Puts the clipboard, fonts and all, in place of the range, which then holds it.</summary>
         Public Sub Paste()
-            Dim chars As List(Of StyledChar) = Clipboard.Select(Function(c) New StyledChar(c.Ch, c.FontName, c.FontSize)).ToList()
+            Dim chars As List(Of StyledChar) = Clipboard.Select(Function(c) c.Copy()).ToList()
             rStart = Story.Replace(rStart, rEnd, chars, Me)
             rEnd = rStart + chars.Count
         End Sub
