@@ -48,6 +48,8 @@ Public Class CollationTests
         Assert.Equal("ປະ|ເທດ|ລາວ|", Breaks("ປະເທດລາວ"))
         Assert.Equal("ໂຮງ|ຮຽນ|", Breaks("ໂຮງຮຽນ"))
         Assert.Equal("ເມືອງ|", Breaks("ເມືອງ"))
+        ' A stray vowel after a word stays alone; the syllable before it keeps its consonant.
+        Assert.Equal("ຂອບ|ໃຈ|າ|", Breaks("ຂອບໃຈາ"))
         Assert.Equal("abc", Breaks("abc"))
     End Sub
 

@@ -12,6 +12,18 @@ Public Class LineBreakingTests
     End Sub
 
     <Fact>
+    Public Sub KeepsCharactersAboveU8000()
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        Assert.Equal("ລາວ" & z & " 한국", New Line_Break().lineBreaking("ລາວ 한국"))
+    End Sub
+
+    <Fact>
+    Public Sub LeavesAStrayVowelAfterAWordAlone()
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        Assert.Equal("ຂອບ" & z & "ໃຈ" & z & "າ", New Line_Break().lineBreaking("ຂອບໃຈາ"))
+    End Sub
+
+    <Fact>
     Public Sub BreaksEveryParagraphOfTheDocument()
         Dim doc As String = ToolRun.CopySample("LineBreak.doc")
         ToolRun.Run("LineBreakingWORD.exe", "WORD_DOCUMENT", doc, "!bCancel_Click")

@@ -18,17 +18,18 @@ Friend Class Line_Break
     Private count As Double = 0
 
     ''' <summary>
-    ''' Errors are shown with MsgBox and not rethrown, so construction succeeds even when the table
-    ''' was not loaded.
+    ''' Errors are shown with MsgBox and then rethrown, so construction fails when the table was not
+    ''' loaded.
     ''' </summary>
     Sub New()
         Try
             If loadMapping() = 0 Then
-                MsgBox("File linebreakalgo.txt does not exist")
+                Throw New IO.FileNotFoundException("File linebreakalgo.txt does not exist")
             End If
 
         Catch e As Exception
             MsgBox(e.Message)
+            Throw
         End Try
     End Sub
 
@@ -2035,11 +2036,12 @@ Friend Class Line_Break
 
         ' list.Length - 2 is the number of real entries, because filterInput adds two spare
         ' entries at the end.
-        While tempStart < list.Length - 2
+        While start < list.Length - 2
 
             putAhead = 0
             A = 0
             tempStart = start
+            putAheadFlag = 0
             ' Every pattern is tried from the same tempStart with collBit 0. A pattern becomes the
             ' choice when its last consumed index (start - 1) is at least as far as the best so
             ' far. So the longest match wins, and a tie goes to the pattern tested later in the
@@ -2055,8 +2057,10 @@ Friend Class Line_Break
                 End If
             End If
 
-            ' Each test advances start by reference, so it must be reset before the next one.
+            ' Each test advances start by reference and may set putAheadFlag, so both are reset
+            ' before the next one.
             start = tempStart
+            putAheadFlag = 0
 
             If conditionTwo(start, putAheadFlag, 0) = 1 Then
                 If start - 1 >= putAhead Then
@@ -2068,6 +2072,7 @@ Friend Class Line_Break
             End If
 
             start = tempStart
+            putAheadFlag = 0
 
 
             If conditionThree(start, putAheadFlag, 0) = 1 Then
@@ -2080,6 +2085,7 @@ Friend Class Line_Break
             End If
 
             start = tempStart
+            putAheadFlag = 0
 
             If conditionFour(start, putAheadFlag, 0) = 1 Then
                 If start - 1 >= putAhead Then
@@ -2092,6 +2098,7 @@ Friend Class Line_Break
 
 
             start = tempStart
+            putAheadFlag = 0
 
             If conditionFive(start, putAheadFlag, 0) = 1 Then
                 If start - 1 >= putAhead Then
@@ -2103,6 +2110,7 @@ Friend Class Line_Break
             End If
 
             start = tempStart
+            putAheadFlag = 0
 
 
             If conditionSix(start, putAheadFlag, 0) = 1 Then
@@ -2115,6 +2123,7 @@ Friend Class Line_Break
             End If
 
             start = tempStart
+            putAheadFlag = 0
 
 
             If conditionSeven(start, putAheadFlag, 0) = 1 Then
@@ -2127,6 +2136,7 @@ Friend Class Line_Break
             End If
 
             start = tempStart
+            putAheadFlag = 0
 
             If conditionEight(start, putAheadFlag, 0) = 1 Then
                 If start - 1 >= putAhead Then
@@ -2138,6 +2148,7 @@ Friend Class Line_Break
             End If
 
             start = tempStart
+            putAheadFlag = 0
 
             If conditionNine(start, putAheadFlag, 0) = 1 Then
                 If start - 1 >= putAhead Then
@@ -2150,6 +2161,7 @@ Friend Class Line_Break
 
 
             start = tempStart
+            putAheadFlag = 0
 
             If conditionTen(start, putAheadFlag, 0) = 1 Then
                 If start - 1 >= putAhead Then
@@ -2162,6 +2174,7 @@ Friend Class Line_Break
             End If
 
             start = tempStart
+            putAheadFlag = 0
 
             If conditionEleven(start, putAheadFlag, 0) = 1 Then
                 If start - 1 >= putAhead Then
@@ -2173,6 +2186,7 @@ Friend Class Line_Break
             End If
 
             start = tempStart
+            putAheadFlag = 0
 
             If conditionTwelve(start, putAheadFlag, 0) = 1 Then
                 If start - 1 >= putAhead Then
@@ -2184,6 +2198,7 @@ Friend Class Line_Break
             End If
 
             start = tempStart
+            putAheadFlag = 0
 
             If conditionThirteen(start, putAheadFlag, 0) = 1 Then
                 If start - 1 >= putAhead Then
@@ -2196,6 +2211,7 @@ Friend Class Line_Break
 
 
             start = tempStart
+            putAheadFlag = 0
 
 
             If conditionFourteen(start, putAheadFlag, 0) = 1 Then
@@ -2208,6 +2224,7 @@ Friend Class Line_Break
             End If
 
             start = tempStart
+            putAheadFlag = 0
 
             If conditionFifteen(start, putAheadFlag, 0) = 1 Then
                 If start - 1 >= putAhead Then
@@ -2328,11 +2345,12 @@ Friend Class Line_Break
 
     ''' <summary>
     ''' Writes list entries 0 to count - 1 back into input at their ps slots; list.Length - 3 leaves
-    ''' out the two spare entries.
+    ''' out the two spare entries. A b = 1 that filterInput set on a slot is kept.
     ''' </summary>
     Private Sub unFilterInput()
         Dim fill_countLoop As Integer
         For fill_countLoop = 0 To list.Length - 3
+            If input(list(fill_countLoop).ps).b = 1 Then list(fill_countLoop).b = 1
             input(list(fill_countLoop).ps) = list(fill_countLoop)
         Next
     End Sub

@@ -8,17 +8,18 @@ Public Class Line_Break
     Dim count As Double = 0
 
     ''' <summary>
-    ''' A missing file only shows a message. The instance is still created with the Mapping slots
-    ''' left Nothing, so classifyInput cannot index them.
+    ''' A missing or unreadable file shows a message, and the exception then goes on to the caller,
+    ''' so no instance is created without the Mapping tables.
     ''' </summary>
     Sub New()
         Try
             If Me.loadMapping() = 0 Then
-                MsgBox("File linebreakingalgo.txt does not exist")
+                Throw New IO.FileNotFoundException("File linebreakingalgo.txt does not exist")
             End If
 
         Catch ex As Exception
             MsgBox(ex.Message)
+            Throw
         End Try
     End Sub
     ''' <summary>
@@ -37,7 +38,7 @@ Public Class Line_Break
             tempory(i) = New collLaoChar
         Next
         For i = 0 To text.Length - 1
-            tempory(i).u = Convert.ToInt16(text(i)) 'Convert String input to Laostring
+            tempory(i).u = Convert.ToInt32(text(i)) 'Convert String input to Laostring
 
             ' When a Lao tone mark (U+0EC8 to U+0ECB) is directly followed by a vowel sign U+0EB4
             ' to U+0EB9 or U+0ECD, the two are swapped so the vowel comes first. The returned
@@ -1550,10 +1551,11 @@ Public Class Line_Break
         ex = 0
         ' list has two padding entries after the Lao characters, so Length - 2 is the number of
         ' real entries. The loop stops once a syllable start reaches it.
-        While f0 < Me.list.Length - 2
+        While i < Me.list.Length - 2
             k = 0
             ex = 0
             f0 = i
+            oFlag = 0
             ' A condition leaves i one past the last element it took, so i - 1 is the index of the
             ' syllable's final character.
             If conditionOne(i, oFlag, 0) = 1 Then
@@ -1561,14 +1563,15 @@ Public Class Line_Break
                 ' character is list index 0 is therefore treated as unmatched.
                 If i - 1 >= k Then
                     k = i - 1
-                    ' oFlag is not cleared before each try. A value set by an attempt that was
-                    ' rejected here carries into the next condition and can end up in lastx.
+                    ' oFlag is cleared before each try, so lastx holds only what the accepted
+                    ' condition set.
                     lastx = oFlag
                     oFlag = 0
                     ex = 1
                 End If
             End If
             i = f0
+            oFlag = 0
             If conditionTwo(i, oFlag, 0) = 1 Then
                 If i - 1 >= k Then
                     k = i - 1
@@ -1578,6 +1581,7 @@ Public Class Line_Break
                 End If
             End If
             i = f0
+            oFlag = 0
             If conditionThree(i, oFlag, 0) = 1 Then
                 If i - 1 >= k Then
                     k = i - 1
@@ -1587,6 +1591,7 @@ Public Class Line_Break
                 End If
             End If
             i = f0
+            oFlag = 0
             If conditionFour(i, oFlag, 0) = 1 Then
                 If i - 1 >= k Then
                     k = i - 1
@@ -1596,6 +1601,7 @@ Public Class Line_Break
                 End If
             End If
             i = f0
+            oFlag = 0
             If conditionFive(i, oFlag, 0) = 1 Then
                 If i - 1 >= k Then
                     k = i - 1
@@ -1605,6 +1611,7 @@ Public Class Line_Break
                 End If
             End If
             i = f0
+            oFlag = 0
             If conditionSix(i, oFlag, 0) = 1 Then
                 If i - 1 >= k Then
                     k = i - 1
@@ -1614,6 +1621,7 @@ Public Class Line_Break
                 End If
             End If
             i = f0
+            oFlag = 0
             If conditionSeven(i, oFlag, 0) = 1 Then
                 If i - 1 >= k Then
                     k = i - 1
@@ -1623,6 +1631,7 @@ Public Class Line_Break
                 End If
             End If
             i = f0
+            oFlag = 0
             If conditionEight(i, oFlag, 0) = 1 Then
                 If i - 1 >= k Then
                     k = i - 1
@@ -1632,6 +1641,7 @@ Public Class Line_Break
                 End If
             End If
             i = f0
+            oFlag = 0
             If conditionNine(i, oFlag, 0) = 1 Then
                 If i - 1 >= k Then
                     k = i - 1
@@ -1641,6 +1651,7 @@ Public Class Line_Break
                 End If
             End If
             i = f0
+            oFlag = 0
             If conditionTen(i, oFlag, 0) = 1 Then
                 If i - 1 >= k Then
                     k = i - 1
@@ -1650,6 +1661,7 @@ Public Class Line_Break
                 End If
             End If
             i = f0
+            oFlag = 0
             If conditionEleven(i, oFlag, 0) = 1 Then
                 If i - 1 >= k Then
                     k = i - 1
@@ -1659,6 +1671,7 @@ Public Class Line_Break
                 End If
             End If
             i = f0
+            oFlag = 0
             If conditionTwelve(i, oFlag, 0) = 1 Then
                 If i - 1 >= k Then
                     k = i - 1
@@ -1668,6 +1681,7 @@ Public Class Line_Break
                 End If
             End If
             i = f0
+            oFlag = 0
             If conditionThirteen(i, oFlag, 0) = 1 Then
                 If i - 1 >= k Then
                     k = i - 1
@@ -1677,6 +1691,7 @@ Public Class Line_Break
                 End If
             End If
             i = f0
+            oFlag = 0
             If conditionFourteen(i, oFlag, 0) = 1 Then
                 If i - 1 >= k Then
                     k = i - 1
@@ -1686,6 +1701,7 @@ Public Class Line_Break
                 End If
             End If
             i = f0
+            oFlag = 0
             If conditionFifteen(i, oFlag, 0) = 1 Then
                 If i - 1 >= k Then
                     k = i - 1
@@ -1783,11 +1799,12 @@ Public Class Line_Break
     ''' <summary>
     ''' Puts each real list entry back into input at its position ps, skipping the two padding
     ''' entries. The entries are the list objects themselves, so b set by testConditions goes with
-    ''' them.
+    ''' them, and a b = 1 that filterInput set on a position is kept.
     ''' </summary>
     Private Sub unFilterInput()
         Dim i As Integer = 0
         For i = 0 To Me.list.Length - 3
+            If Me.input(Me.list(i).ps).b = 1 Then Me.list(i).b = 1
             Me.input(Me.list(i).ps) = Me.list(i)
         Next
     End Sub
