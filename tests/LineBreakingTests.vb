@@ -34,4 +34,15 @@ Public Class LineBreakingTests
             File.ReadAllLines(doc))
     End Sub
 
+    <Fact>
+    Public Sub BreaksAParagraphThatStartsWithWhiteSpaceSegmentBySegment()
+        Dim doc As String = ToolRun.CopySample("LineBreak.doc")
+        Dim lines() As String = File.ReadAllLines(doc)
+        lines(1) = " ປະເທດລາວ ງາມຫຼາຍ"
+        File.WriteAllLines(doc, lines)
+        ToolRun.Run("LineBreakingWORD.exe", "WORD_DOCUMENT", doc, "!bCancel_Click")
+        ' The spaces stay as they were, with no break next to them; the last segment stays selected.
+        Assert.Equal(" ປະ" & z & "ເທດ" & z & "ລາວ «ງາມ" & z & "ຫຼາຍ»", File.ReadAllLines(doc)(1))
+    End Sub
+
 End Class

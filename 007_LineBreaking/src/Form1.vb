@@ -89,11 +89,11 @@ Public Class Form1
                         rng.SetRange(rngStart, segEnd)
                         rng.Select()
 
-                        ' White space right at the segment start leaves it empty, so skip one
-                        ' position and take the rest up to curEnd.
+                        ' White space right at the segment start leaves it empty. It stays empty,
+                        ' and the text after the white space is broken as the next segment.
                         If rngStart = segEnd Then
                             rngStart = rngStart + 1
-                            segEnd = curEnd
+                            segEnd = rngStart
                             rng.SetRange(rngStart, segEnd)
                         End If
 

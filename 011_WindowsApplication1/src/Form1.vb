@@ -23,7 +23,7 @@ Public Class Form1
         End Try
 
         pBar.Minimum = 0
-        ' The bar moves by one per slide, after that slide and the master shapes are done.
+        ' The bar moves by one per slide, after that slide is done.
         pBar.Maximum = ppPres.Slides.Count
 
         Me.Show()
@@ -47,46 +47,46 @@ Public Class Form1
                         End
                     End If
                 Next
-
-                ' This loop sits inside the slide loop, so it runs once for every slide.
-                For i = 1 To ppPres.SlideMaster.Shapes.Count
-
-                    pshape = ppPres.SlideMaster.Shapes(i)
-
-                    ' Embedded OLE objects are never touched.
-                    If pshape.Type = Microsoft.Office.Core.MsoShapeType.msoEmbeddedOLEObject Then
-                        'Do nothing
-                    Else
-                        If pshape.HasTextFrame = Microsoft.Office.Core.MsoTriState.msoTrue Then
-                            BreakInShape(pshape)
-                        ElseIf pshape.HasTable = Microsoft.Office.Core.MsoTriState.msoTrue Then
-                            BreakInShape(pshape)
-                        ElseIf pshape.Type = Microsoft.Office.Core.MsoShapeType.msoTextEffect Then
-                            BreakInShape(pshape)
-                        Else
-                            ' HasDiagramNode can throw on some shapes. Those shapes are skipped.
-                            Try
-                                If pshape.HasDiagramNode = Microsoft.Office.Core.MsoTriState.msoTrue Then
-                                    BreakInShape(pshape)
-                                End If
-                            Catch err As Exception
-
-                            End Try
-                        End If
-                    End If
-                    System.Windows.Forms.Application.DoEvents()
-                    If terminator Then
-                        MsgBox("Line breaking process is canceled", MsgBoxStyle.OkOnly + MsgBoxStyle.Information)
-                        End
-                    End If
-                Next
                 pBar.Value += 1
+            Next
+
+            ' The master shapes are done once, after all the slides.
+            For i = 1 To ppPres.SlideMaster.Shapes.Count
+
+                pshape = ppPres.SlideMaster.Shapes(i)
+
+                ' Embedded OLE objects are never touched.
+                If pshape.Type = Microsoft.Office.Core.MsoShapeType.msoEmbeddedOLEObject Then
+                    'Do nothing
+                Else
+                    If pshape.HasTextFrame = Microsoft.Office.Core.MsoTriState.msoTrue Then
+                        BreakInShape(pshape)
+                    ElseIf pshape.HasTable = Microsoft.Office.Core.MsoTriState.msoTrue Then
+                        BreakInShape(pshape)
+                    ElseIf pshape.Type = Microsoft.Office.Core.MsoShapeType.msoTextEffect Then
+                        BreakInShape(pshape)
+                    Else
+                        ' HasDiagramNode can throw on some shapes. Those shapes are skipped.
+                        Try
+                            If pshape.HasDiagramNode = Microsoft.Office.Core.MsoTriState.msoTrue Then
+                                BreakInShape(pshape)
+                            End If
+                        Catch err As Exception
+
+                        End Try
+                    End If
+                End If
+                System.Windows.Forms.Application.DoEvents()
+                If terminator Then
+                    MsgBox("Line breaking process is canceled", MsgBoxStyle.OkOnly + MsgBoxStyle.Information)
+                    End
+                End If
             Next
 
         Catch er As Exception
             MsgBox(er.Message, MsgBoxStyle.Critical)
         End Try
-        ' This is also reached after an error message from the loop above.
+        ' This is also reached after an error message from the loops above.
         Label1.Text = "Line breaking process is completed"
         Button1.Text = "OK"
     End Sub
@@ -166,7 +166,7 @@ Public Class Form1
                                 rtemp = pshape.Table.Cell(i, k).Shape.TextFrame.TextRange.Characters(index, j)
                                 result = linebreak.lineBreaking(rtemp.Text)
                                 rtemp.Text = result
-                                index = index + result.Length
+                                index = index + result.Length - 1
                                 lenGth = pshape.Table.Cell(i, k).Shape.TextFrame.TextRange.Length
                             End If
                             index = index + 1
@@ -207,7 +207,7 @@ Public Class Form1
                                         rtemp = pshape.Diagram.Nodes(k).TextShape.TextFrame.TextRange.Characters(index, j)
                                         result = linebreak.lineBreaking(rtemp.Text)
                                         rtemp.Text = result
-                                        index = index + result.Length
+                                        index = index + result.Length - 1
                                         lenGth = pshape.Diagram.Nodes(k).TextShape.TextFrame.TextRange.Length
 
                                     End If
@@ -238,7 +238,7 @@ Public Class Form1
                                         rtemp = pshape.Diagram.Nodes(k).Shape.TextFrame.TextRange.Characters(index, j)
                                         result = linebreak.lineBreaking(rtemp.Text)
                                         rtemp.Text = result
-                                        index = index + result.Length
+                                        index = index + result.Length - 1
                                         lenGth = pshape.Diagram.Nodes(k).Shape.TextFrame.TextRange.Length
                                     End If
                                     index = index + 1
