@@ -26,6 +26,9 @@ Public Class SpellCheckerTests
         ' Long words are looked up by letter pairs, short ones by letters.
         Assert.True(sc.SpellCheck("ໂຮງຮຽມ", suggestions))
         Assert.Equal(New Object() {"ໂຮງຮຽນ", "ນັກຮຽນ"}, suggestions.ToArray())
+        ' ພາສາ shares only its last letter pair, ສາ, with ພະສາ.
+        Assert.True(sc.SpellCheck("ພະສາ", suggestions))
+        Assert.Equal("ພາສາ", suggestions(0))
         Assert.True(sc.SpellCheck("ຮຽມ", suggestions))
         Assert.Equal("ຮຽນ", suggestions(0))
     End Sub

@@ -111,6 +111,7 @@ Public Class Segmentation
             ' Zero only when every word is in wordlist; such a split ends the search and later
             ' splits are not tried.
             If sent(index).dicNeg = 0 Then
+                form.Label3.Text = ""
                 Return sent(index)
             End If
 
@@ -152,14 +153,15 @@ Public Class Segmentation
             syllableCount = syllableCount + f
 
             For j As Integer = 0 To SYLL.Length - 1
-                ' One is added to every pair so no bigram count is zero.
+                ' One is added to every pair so no bigram count is zero, and so to the total.
                 Dim count As Integer = 1 + br.ReadInt32
 
                 bigram3(i, j) = count
-                grandCount = grandCount + count
+                grandCount = grandCount + 1
             Next
 
         Next
+        br.Close()
 
     End Sub
 
@@ -182,11 +184,11 @@ Public Class Segmentation
             s = temps.Split(ChrW(8203)) 'ZeroWidthSpace
             For y As Integer = 0 To s.Length - 2
                 ' Tokens not starting with a Lao character become "punc", counted only if
-                ' UniqueSyllables.txt lists "punc".
-                If isLao(AscW(s(y)(0))) = False Then
+                ' UniqueSyllables.txt lists "punc". An empty token stays empty, as in makeFrequency.
+                If s(y) <> "" AndAlso isLao(AscW(s(y)(0))) = False Then
                     s(y) = "punc"
                 End If
-                If isLao(AscW(s(y + 1)(0))) = False Then
+                If s(y + 1) <> "" AndAlso isLao(AscW(s(y + 1)(0))) = False Then
                     s(y + 1) = "punc"
                 End If
                 tempi = Array.IndexOf(SYL, s(y))
@@ -252,6 +254,12 @@ Public Class Segmentation
                 End If
             Next
         Next
+        ' The last line's tail has no next line to flush it.
+        If s <> "" Then
+            If isLao(AscW(s(0))) = False Then s = "punc"
+            SYL(p) = s
+            addHash(s)
+        End If
 
         Dim temps(hash.Count) As String
         Dim tempi(hash.Count) As Integer

@@ -102,7 +102,7 @@ Public Class SpellChecker
         For i = 1 To dis.Length - 1
             If Not dis(i) Is Nothing Then
                 For j = 0 To dis(i).Count - 1
-                    suggestions.Add(wordlist(dis(i)(j)))
+                    If Not suggestions.Contains(wordlist(dis(i)(j))) Then suggestions.Add(wordlist(dis(i)(j)))
                     m = m + 1
                 Next
             End If
@@ -256,10 +256,10 @@ Public Class SpellChecker
                 For j = 0 To wordlist.Item(i).length - 2
                     k = j
                     If Not lc.charNo(wordlist.Item(i)(k)) = -1 Then
-                        While j < wordlist.Item(i).length - 2 AndAlso lc.charNo(wordlist.Item(i)(j + 1)) = -1
+                        While j <= wordlist.Item(i).length - 2 AndAlso lc.charNo(wordlist.Item(i)(j + 1)) = -1
                             j = j + 1
                         End While
-                        If j < wordlist.Item(i).length - 2 Then
+                        If j < wordlist.Item(i).length - 1 Then
                             WBigram(lc.charNo(wordlist.Item(i)(k)), lc.charNo(wordlist.Item(i)(j + 1))).Add(i)
                         End If
                     End If
