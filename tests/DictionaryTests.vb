@@ -61,4 +61,25 @@ Public Class DictionaryTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SaysWhenTheDictionaryCannotBeRead()
+        Using form As Lao_Dictionary.Form1 = LoadedForm(Nothing)
+            ' From another working folder, .\Dictionary\Lao.mdb is not there.
+            Environment.CurrentDirectory = IO.Path.GetTempPath()
+            Dim messages As Integer = 0
+            Using closer As New Windows.Forms.Timer With {.Interval = 200}
+                AddHandler closer.Tick, Sub()
+                                            For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToArray()
+                                                messages += 1
+                                                box.Close()
+                                            Next
+                                        End Sub
+                closer.Start()
+                Translate(form, "house")
+            End Using
+            Environment.CurrentDirectory = ToolRun.Folder
+            Assert.Equal(1, messages)
+        End Using
+    End Sub
+
 End Class

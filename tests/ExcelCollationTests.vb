@@ -27,6 +27,8 @@ Public Class ExcelCollationTests
         Dim output As String = ToolRun.Run("ExcelCollation.exe", "EXCEL_WORKBOOK", book, "!SortBtn_Click_1")
         Assert.Contains("MSG: OK Please select some text to sort", output)
         Assert.Equal(Workbook("B2", "1" & vbTab & "ຂາ", "2" & vbTab & "ເກົ່າ", "3" & vbTab & "ກາ"), File.ReadAllText(book))
+        ' Excel running with no workbook open has no selection at all.
+        Assert.Contains("MSG: OK Please select some text to sort", ToolRun.Run("ExcelCollation.exe", "EXCEL_WORKBOOK", "", "!SortBtn_Click_1"))
     End Sub
 
 End Class

@@ -19,4 +19,23 @@ Public Class ExcelConversionTests
         Assert.Equal(original, File.ReadAllText(book))
     End Sub
 
+    <Fact>
+    Public Sub ConvertsTheRestOfACellAfterARunGrows()
+        Dim book As String = ToolRun.CopySample("excel-conversion.txt")
+        ' Lao Classic's þ becomes the pair ຫນ, so the cell is one character longer after it.
+        File.WriteAllText(book, "# sheet Pairs" & vbLf & "{Lao Classic:12}þ{Times New Roman:12} x{Lao Classic:12}¡" & vbLf)
+        ToolRun.Run("ExcelConversion.exe", "EXCEL_WORKBOOK", book, "!btnConvert_Click")
+        Assert.Equal("# sheet Pairs" & vbLf & "{Phetsarath OT:12}ຫນ{Times New Roman:12} x{Phetsarath OT:12}ກ" & vbLf,
+                     File.ReadAllText(Path.Combine(Path.GetDirectoryName(book), "excel-conversion(Unicode).txt")))
+    End Sub
+
+    <Fact>
+    Public Sub SaysWhenTheCopyCannotBeSaved()
+        Dim book As String = ToolRun.CopySample("excel-conversion.txt")
+        Dim output As String = ToolRun.Run("ExcelConversion.exe", "EXCEL_WORKBOOK", book,
+                                           "txtSaveAs.Text=" & Path.Combine(Path.GetDirectoryName(book), "missing", "copy.txt"), "!btnConvert_Click", "close")
+        Assert.Contains("MSG: OK Could not find a part of the path", output)
+        Assert.DoesNotContain("Conversion is complete", output)
+    End Sub
+
 End Class

@@ -21,6 +21,8 @@ Public Class LaoConversionTests
         Assert.Equal("A ກ" & ChrW(&HEC8), conv.Convert2Unicode("A " & ChrW(&HA1) & ChrW(&H2018), 1))
         Assert.Equal("ຫນ~", conv.Convert2Unicode("N~", 2))
         Assert.Equal("ຫມ", conv.Convert2Unicode(ChrW(&HFF), 1))
+        ' Codes beyond the array map's rows: Lao itself (U+0E81) and U+25CF.
+        Assert.Equal("ກ" & ChrW(&H25CF), conv.Convert2Unicode("ກ" & ChrW(&H25CF), 1))
     End Sub
 
 End Class

@@ -111,6 +111,7 @@ Public Class Form1
                     transText.Text = "Could not find"
                 End If
             Catch ex As System.Exception
+                MsgBox(ex.Message, MsgBoxStyle.Critical)
             End Try
         End If
     End Sub
@@ -139,7 +140,7 @@ Public Class Form1
             End
         End Try
 
-        xlCells = xlApp.Selection
+        xlCells = TryCast(xlApp.Selection, Range)
 
         Try
 

@@ -26,9 +26,9 @@ Public Class Form1
             End
         End Try
 
-        myRange = xlApp.Selection
+        myRange = TryCast(xlApp.Selection, Excel.Range)
 
-        If myRange.Rows.Count = 1 AndAlso myRange.Columns.Count = 1 Then
+        If myRange Is Nothing OrElse (myRange.Rows.Count = 1 AndAlso myRange.Columns.Count = 1) Then
             MsgBox("Please select some text to sort", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
             Me.Close()
             End
@@ -40,6 +40,7 @@ Public Class Form1
 
         RadioButton1.Checked = True
         RadioAscending.Checked = True
+        ComboBox1.DropDownStyle = ComboBoxStyle.DropDownList
         ComboBox1.SelectedIndex = 0
 
         Show()

@@ -53,8 +53,7 @@ Public Class Form1
           "(*.dBF)|*.dBF|" & _
           "(*.XLA)|*.XLA|" & _
           "(*.XLL)|*.XLL"
-            OFD.ShowDialog()
-            If OFD.FileName = "" Then
+            If OFD.ShowDialog() <> DialogResult.OK OrElse OFD.FileName = "" Then
                 Exit Sub
             End If
             txtBrowse.Text = OFD.FileName
@@ -69,8 +68,9 @@ Public Class Form1
     Private Sub btnSaveAs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSaveAs.Click
         Try
             SFD.Filter = "Excel Files(*.XLS)|*.XLS"
-            SFD.ShowDialog()
-            txtSaveAs.Text = SFD.FileName
+            If SFD.ShowDialog() = DialogResult.OK Then
+                txtSaveAs.Text = SFD.FileName
+            End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Fabrikam Labs Laos")
         End Try
@@ -151,6 +151,7 @@ Public Class Form1
                 ' Alerts are turned off so Excel prompts cannot block the automated SaveAs.
                 xlApp.DisplayAlerts = False
                 xlBook.SaveAs(txtSaveAs.Text)
+                xlApp.DisplayAlerts = True
             End If
 
             Try
@@ -162,6 +163,8 @@ Public Class Form1
                 xlBook = xlApp.Workbooks.Open(txtSaveAs.Text)
                 xlApp.Range("A1").Activate()
             Catch ex As Exception
+                ' A failed reopen leaves xlBook on the source, which must not be converted.
+                If Not xlBook.FullName = txtSaveAs.Text Then Throw
             End Try
             Call ConvertExcel(xlApp, xlBook)
             MsgBox("Conversion is complete", MsgBoxStyle.Information, "Fabrikam Labs Laos")
@@ -172,9 +175,11 @@ Public Class Form1
                 xlBook.Save()
 
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Critical, "Fabrikam Labs Laos")
             End Try
             Me.Close()
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Fabrikam Labs Laos")
         End Try
     End Sub
 
@@ -239,7 +244,7 @@ Public Class Form1
 
     Private Sub Form1_Closed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Closed
         Try
-            If Not xlBook Is Nothing And xlBook.Name = xlBook.FullName Then
+            If Not xlBook Is Nothing AndAlso xlBook.Name = xlBook.FullName Then
                 xlBook.Save()
             End If
             If Not xlApp Is Nothing Then

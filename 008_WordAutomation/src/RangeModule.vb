@@ -42,9 +42,10 @@ Module RangeModule
                         If Not IsNumeric(col.Value()) Then
                             Try
 
-                                ' The end value is read once, before any run in the cell is
-                                ' rewritten, so a different converted length does not change it.
-                                For i = 1 To col.Characters.Count
+                                ' The end value is read again on every pass, as a rewritten run
+                                ' can make the cell shorter or longer.
+                                i = 1
+                                Do While i <= col.Characters.Count
 
                                     Dim ordVal As String = AscW(col.Characters(i, 1).Text)
 
@@ -77,7 +78,8 @@ Module RangeModule
                                         i = i + arrconverted(0).Length - 1
 
                                     End If
-                                Next
+                                    i += 1
+                                Loop
                             Catch ex As Exception
                                 MsgBox(ex.Message)
                             End Try
@@ -90,7 +92,7 @@ NextColIteration:
 
                     intCount += 1
                     Form1.progBar.Value += 1
-                Loop While Not col.Address = rangeString And Not col Is Nothing
+                Loop While Not col Is Nothing AndAlso Not col.Address = rangeString
 
                 arrconverted = Nothing
             End If
@@ -109,7 +111,7 @@ NextColIteration:
             ConvertRange = intCount
 
         Catch ex As Exception
-
+            Throw New Exception(ex.Message)
         End Try
 
     End Function

@@ -152,8 +152,9 @@ Public Class LaoConversion
 				If lao_char >= 8000 Then
 					lao_char -= shift_cp
 				End If
-				' A zero first slot means no mapping, so the character passes through unchanged.
-				If mapdata2(lao_char, 0) <> 0 Then
+				' A code outside the table or a zero first slot means no mapping, so the character
+				' passes through unchanged.
+				If lao_char <= mapdata2.GetUpperBound(0) AndAlso mapdata2(lao_char, 0) <> 0 Then
 					uc_string &= ChrW(mapdata2(lao_char, 0))
 					If mapdata2(lao_char, 1) <> 0 Then
 						uc_string &= ChrW(mapdata2(lao_char, 1))
