@@ -18,4 +18,31 @@ Public Class PowerPointConversionTests
         Assert.Equal(original, File.ReadAllText(source))
     End Sub
 
+    <Fact>
+    Public Sub WaitsForATargetPathWhenItIsEmpty()
+        Dim source As String = ToolRun.CopySample("LegacyFonts.ppt")
+        Dim target As String = Path.Combine(Path.GetDirectoryName(source), "Chosen.ppt")
+        Dim output As String = ToolRun.Run("PowerPointConversion.exe", "POWERPOINT_PRESENTATION", source,
+            "txtSaveAs.Text=", "!btnConvert_Click", "txtSaveAs.Text=" & target, "!btnConvert_Click")
+        Assert.Contains("Please select the path", output)
+        Assert.Contains("successfully completed", output)
+        Assert.True(File.Exists(target))
+    End Sub
+
+    <Fact>
+    Public Sub ReportsATargetThatCannotBeWritten()
+        Dim source As String = ToolRun.CopySample("LegacyFonts.ppt")
+        Dim target As String = Path.Combine(Path.GetDirectoryName(source), "missing", "LegacyFonts.ppt")
+        Dim output As String = ToolRun.Run("PowerPointConversion.exe", "POWERPOINT_PRESENTATION", source,
+            "txtSaveAs.Text=" & target, "!btnConvert_Click")
+        Assert.Contains("MSG:", output)
+    End Sub
+
+    <Fact>
+    Public Sub StaysOpenWithoutPowerPointForAFileToBeBrowsed()
+        Dim output As String = ToolRun.Run("PowerPointConversion.exe", Nothing, Nothing, "!btnConvert_Click", "close")
+        Assert.Contains("No active Powerpoint application", output)
+        Assert.Contains("Please select a file", output)
+    End Sub
+
 End Class

@@ -72,7 +72,7 @@ Partial Public Class Automation
             hasActivePresentation = True
         Catch ex As Exception
             MsgBox("No active Powerpoint application", vbInformation, "PAN Localization Laos")
-            Me.Close()
+            btnBrowse.Select()
         End Try
 
         If hasActiveApplication Then
@@ -112,7 +112,7 @@ Partial Public Class Automation
         Select Case btnConvert.Text
             Case "To &Unicode"
                 btnConvert.Text = "&Stop Process"
-                ' Cleared before each run. The stop branch below sets it True.
+                ' Cleared before each run. The stop branch below and the Closed handler set it True.
                 terminator = False
                 btnBrowse.Enabled = False
                 btnSaveAs.Enabled = False
@@ -139,6 +139,10 @@ Partial Public Class Automation
                         If txtSaveAs.Text.Trim = "" Then
                             MsgBox("Please select the path to Save the converted document.", MsgBoxStyle.Information, "PAN Localization Laos")
                             btnSaveAs.Select()
+                            btnConvert.Text = "To &Unicode"
+                            btnBrowse.Enabled = True
+                            btnSaveAs.Enabled = True
+                            Exit Sub
                         Else
                             If hasActivePresentation Then
                                 If ExistsPresentation(txtBrowse.Text.ToString) Then
@@ -173,7 +177,7 @@ Partial Public Class Automation
                                         txtBrowse.Text = txtSaveAs.Text
                                         Me.Close()
                                     Catch ex As Exception
-
+                                        If terminator = False Then MsgBox(ex.Message & vbNewLine & "Exception Source: " & ex.Source, MsgBoxStyle.Critical, "PAN Localization Laos")
                                     End Try
                                 Else
 
@@ -201,6 +205,7 @@ Partial Public Class Automation
                                         Convert(Me)
                                         myPresent.Save()
                                     Catch ex As Exception
+                                        If terminator = False Then MsgBox(ex.Message & vbNewLine & "Exception Source: " & ex.Source, MsgBoxStyle.Critical, "PAN Localization Laos")
                                     End Try
                                 End If
                             End If
@@ -210,6 +215,7 @@ Partial Public Class Automation
 
                 End If
                 PBar.Value = 0
+                btnConvert.Text = "To &Unicode"
                 Me.Close()
             Case "&Stop Process"
                 Try
@@ -228,8 +234,9 @@ Partial Public Class Automation
     End Sub
 
     Private Sub Automation_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
-        If PBar.Value < 1000 And btnConvert.Text.ToString = "Stop Conversion Process" Then
+        If PBar.Value < 1000 And btnConvert.Text.ToString = "&Stop Process" Then
             Try
+                terminator = True
                 myPresent.Save()
                 myPresent.Close()
             Catch ex As Exception

@@ -141,6 +141,7 @@ Module Component
             pForm.txtBrowse.Text = ""
             pForm.txtSaveAs.Text = ""
         Catch ex As Exception
+            MsgBox(ex.Message & vbNewLine & "Exception Source: " & ex.Source, MsgBoxStyle.Critical, "PAN Localization Laos")
             pForm.txtBrowse.Text = ""
             pForm.txtSaveAs.Text = ""
             pForm.btnConvert.Text = "To Unicode"
@@ -150,9 +151,9 @@ Module Component
     'funciton get length of text string
     Public Function SLength(ByVal pTextRange As PowerPoint.TextRange, ByVal pIndexFrom As Integer) As Integer
         If terminator Then Exit Function
-        ' A line break or tab is always a run of its own, so conversion never crosses a paragraph
-        ' or tab stop.
-        If pTextRange.Characters(pIndexFrom, 1).Text = vbCrLf Or _
+        ' A paragraph break (vbCr) or tab is always a run of its own, so conversion never crosses a
+        ' paragraph or tab stop.
+        If pTextRange.Characters(pIndexFrom, 1).Text = vbCr Or _
         pTextRange.Characters(pIndexFrom, 1).Text = vbTab Then
             Return 1
         End If
@@ -183,7 +184,7 @@ Module Component
         linecount = pIndexFrom + 1
         Do While linecount <= pTextRange.Length
             ptext = pTextRange.Characters(linecount, 1)
-            If ptext.Text = vbCrLf Or _
+            If ptext.Text = vbCr Or _
             ptext.Text = vbTab Then
                 Return linecount - pIndexFrom
             End If
@@ -247,7 +248,7 @@ Module Component
         Dim checksize As Single
         checkfont = Microsoft.VisualBasic.Left(ptextrange.Characters(1, 1).Font.Name, 4)
         checksize = ptextrange.Characters(1, 1).Font.Size
-        temp = ptextrange.Characters(1, 1).Font.Name
+        temp = ptextrange.Characters(1, 1).Font.Name.Trim
         If HSFontList.ContainsKey(temp) Then
             ' The first character's size is scaled by the factor from the list. For example, 18 pt
             ' with factor 1.2 gives 21.6 pt.
@@ -349,7 +350,7 @@ Module Component
                                 ctext.Font.Name = generateFontName(ptext.Font.Name)
                                 ctext.Font.NameComplexScript = generateFontName(ptext.Font.Name)
                                 ctext.Text = strFSUnicode
-                                j = j + strFSUnicode.Length - 2
+                                j = j + strFSUnicode.Length - 1
                                 k = pshape.Table.Cell(m, i).Shape.TextFrame.TextRange.Length
 
                             End If
@@ -389,7 +390,7 @@ Module Component
                                         ctext.Font.Name = generateFontName(ptext.Font.Name)
                                         ctext.Font.NameComplexScript = generateFontName(ptext.Font.Name)
                                         ctext.Text = strFSUnicode
-                                        j = j + strFSUnicode.Length - 2
+                                        j = j + strFSUnicode.Length - 1
                                         k = pshape.Diagram.Nodes.Item(i).TextShape.TextFrame.TextRange.Length
 
                                     End If
@@ -419,7 +420,7 @@ Module Component
                                         ctext.Font.Name = generateFontName(ptext.Font.Name)
                                         ctext.Font.NameComplexScript = generateFontName(ptext.Font.Name)
                                         ctext.Text = strFSUnicode
-                                        j = j + strFSUnicode.Length - 2
+                                        j = j + strFSUnicode.Length - 1
                                         k = pshape.Diagram.Nodes.Item(i).Shape.TextFrame.TextRange.Length
 
                                     End If
