@@ -47,9 +47,23 @@ Public Class WordConversionTests
     <Fact>
     Public Sub RefusesADocumentWithUnsavedChanges()
         Dim source As String = ToolRun.CopySample("LegacyFonts.doc")
-        Dim output As String = ToolRun.Run("wordConversion.exe", "WORD_DOCUMENT", source, "varDoc.Paragraphs.Last.Range.InsertParagraphAfter()", "!btnProcess_Click")
+        Dim output As String = ToolRun.Run("wordConversion.exe", "WORD_DOCUMENT", source, "varDoc.Paragraphs.Last.Range.InsertParagraphAfter()", "!btnProcess_Click", "close")
         Assert.Contains("MSG: OK Please save file before conversion", output)
         Assert.False(File.Exists(Path.Combine(Path.GetDirectoryName(source), "LegacyFonts(Unicode).doc")))
+    End Sub
+
+    ''' <summary>Unicode mode reports Khmer text in a font that FontType.dat does not list.</summary>
+    <Fact>
+    Public Sub ScansUnicodeKhmerInAFontOutsideTheFontTable()
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        Dim source As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        File.WriteAllText(source, "{Khmer OS:12}សួស្តី")
+        Dim doc As Microsoft.Office.Interop.Word.Document = New Microsoft.Office.Interop.Word.ApplicationClass().Documents.Open(source)
+        Dim phrase As New MSWordKHConversion_23Apr07_.KhmerPhrase(doc)
+        Dim found As String = Nothing
+        AddHandler phrase.PhraseChange, Sub() found = phrase.PhraseText
+        phrase.GetKhmerPhrase(doc.Paragraphs(1).Range, MSWordKHConversion_23Apr07_.KhmerPhrase.PhraseType.KhmerUnicode)
+        Assert.Equal("សួស្តី", found)
     End Sub
 
 End Class

@@ -108,7 +108,7 @@ Public Class Form1
                 If varDoc.Saved = True Then
                     If System.IO.File.Exists(txtUniFileName.Text.Trim) = True Then
                         ' Answering No ends the program without saving anything.
-                        If MsgBox("This file is already exist. Do you want to over write it?", MsgBoxStyle.Critical + MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.No Then
+                        If MsgBox("This file is already exist. Do you want to over write it?", MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.No Then
                             End
                         End If
 
@@ -149,6 +149,9 @@ Public Class Form1
                     Close()
                 Else
                     MsgBox("Please save file before conversion", MsgBoxStyle.Exclamation, "Lao Unicode Project")
+                    ' The form stays open, so that the document can be saved and Process pressed again.
+                    btnProcess.Enabled = True : btnBrowse.Enabled = True : btnSave.Enabled = True
+                    Exit Sub
                 End If
             End If
             Me.Height = 200
@@ -236,14 +239,14 @@ Public Class Form1
         Dim strArrayFileName(1) As String
         Try
             strfilename = txtFileName.Text.Trim
-            strArrayFileName = strfilename.Split(".")
+            strArrayFileName = strfilename.Substring(strfilename.LastIndexOfAny("\/".ToCharArray) + 1).Split(".")
             If strArrayFileName.Length > 1 Then
                 btnProcess.Enabled = True
                 txtUniFileName.Text = ""
                 ' The output name inserts "(Unicode)" before the last extension. For example,
                 ' "C:\docs\a.b\report.doc" splits on "." and keeps "doc", giving
-                ' "C:\docs\a.b\report(Unicode).doc". Names without a dot leave the output box and
-                ' the Process button as they were.
+                ' "C:\docs\a.b\report(Unicode).doc". File names without a dot (dots in the folder
+                ' names do not count) leave the output box and the Process button as they were.
                 txtUniFileName.Text = strfilename.Substring(0, strfilename.Length - (strArrayFileName(strArrayFileName.Length - 1).Length + 1)) & "(Unicode)." & strArrayFileName(strArrayFileName.Length - 1)
 
             End If

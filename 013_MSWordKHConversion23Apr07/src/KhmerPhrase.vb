@@ -282,8 +282,10 @@ Partial Public Class KhmerPhrase
                                 Else
                                     snSt = 0
                                 End If
-                                GetHyperlinkINRange(MyWdHyperLink, PType)
+                                ' The display text is kept before the handler may replace it, so
+                                ' the scan end below moves by the change in its length.
                                 Str.Text = MyWdHyperLink.TextToDisplay
+                                GetHyperlinkINRange(MyWdHyperLink, PType)
                                 MyRange.SetRange(MyWdHyperLink.Range.Start, MyWdHyperLink.Range.End + snSt)
                                 TRng.StartRange = MyWdHyperLink.Range.End + snSt
                                 TRng.Endrange = TRng.Endrange + (MyWdHyperLink.TextToDisplay.Length - Str.Text.Length)
@@ -346,7 +348,9 @@ Partial Public Class KhmerPhrase
                                 Str.Range.Endrange = Str.Range.StartRange + Str.Text.Trim.Length
                                 varEndRng = Str.Range.Endrange
                                 varPhraseFontName = Str.FontName
-                                varFontGroup = HSFontList.Item(Str.FontName).group
+                                ' In Unicode mode the font need not be in the table; it then has
+                                ' no group.
+                                If HSFontList.ContainsKey(Str.FontName) Then varFontGroup = HSFontList.Item(Str.FontName).group Else varFontGroup = 0
 
                                 ' The handler must set ReplaceText during this event. A value left
                                 ' empty means the phrase is kept unchanged.
@@ -643,34 +647,37 @@ Partial Public Class KhmerPhrase
         HSFontList = New System.Collections.Hashtable()
 
         Dim i As Integer = 0
-        While ReadFontText.Peek >= 0
-            Dim txtline As String
-            txtline = ReadFontText.ReadLine
-            arrStr = txtline.Split("=")
-            If Not IsNothing(arrStr) Then
-                If arrStr(0).Trim.Length > 0 Then
-                    ' Lines whose first non-blank character is #, ; or ' are treated as comments.
-                    If (arrStr(0).Trim.Chars(0) <> "#" And _
-                        arrStr(0).Trim.Chars(0) <> ";" And _
-                        arrStr(0).Trim.Chars(0) <> "'") Then
-                        ' When a key repeats, the first entry wins and later ones are ignored.
-                        If HSFontList.ContainsKey(arrStr(0).Trim) = False Then
-                            MyFontPro.name = arrStr(1).Trim
-                            ' A data line with fewer than three '=' signs, or a factor or group
-                            ' that will not convert, throws here. CDbl follows the current
-                            ' culture's decimal separator.
-                            MyFontPro.sizefactor = CDbl(arrStr(2).Trim)
-                            MyFontPro.group = CInt(arrStr(3).Trim)
-                            HSFontList.Add(arrStr(0).Trim, MyFontPro)
-                            ' Hashtable.Add boxed a copy of the structure, so clearing it here
-                            ' does not affect the stored row.
-                            MyFontPro = Nothing
+        Try
+            While ReadFontText.Peek >= 0
+                Dim txtline As String
+                txtline = ReadFontText.ReadLine
+                arrStr = txtline.Split("=")
+                If Not IsNothing(arrStr) Then
+                    If arrStr(0).Trim.Length > 0 Then
+                        ' Lines whose first non-blank character is #, ; or ' are treated as comments.
+                        If (arrStr(0).Trim.Chars(0) <> "#" And _
+                            arrStr(0).Trim.Chars(0) <> ";" And _
+                            arrStr(0).Trim.Chars(0) <> "'") Then
+                            ' When a key repeats, the first entry wins and later ones are ignored.
+                            If HSFontList.ContainsKey(arrStr(0).Trim) = False Then
+                                MyFontPro.name = arrStr(1).Trim
+                                ' A data line with fewer than three '=' signs, or a factor or group
+                                ' that will not convert, throws here. CDbl follows the current
+                                ' culture's decimal separator.
+                                MyFontPro.sizefactor = CDbl(arrStr(2).Trim)
+                                MyFontPro.group = CInt(arrStr(3).Trim)
+                                HSFontList.Add(arrStr(0).Trim, MyFontPro)
+                                ' Hashtable.Add boxed a copy of the structure, so clearing it here
+                                ' does not affect the stored row.
+                                MyFontPro = Nothing
+                            End If
                         End If
                     End If
                 End If
-            End If
-        End While
-        ReadFontText.Close()
+            End While
+        Finally
+            ReadFontText.Close()
+        End Try
     End Sub
     ''' <summary>
     ''' Appends a block to data/PANERROR.txt relative to the working directory.
