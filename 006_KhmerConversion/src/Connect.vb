@@ -69,10 +69,13 @@ Public Class Connect
         Path = RootPath + "\Program Files\Lao Standardization"
         ' With Wait set to False, Shell returns once the process has started, so the host is not
         ' blocked and the directory can be put back at once. If Shell throws, for example on a
-        ' missing file, the restore line is not reached.
-        Shell(Path + "\PowerPointDictionary.exe", vbNormalFocus, False)
-        'Reset Product Path
-        System.Environment.CurrentDirectory = OrigPath
+        ' missing file, Finally still puts it back.
+        Try
+            Shell(Path + "\PowerPointDictionary.exe", vbNormalFocus, False)
+        Finally
+            'Reset Product Path
+            System.Environment.CurrentDirectory = OrigPath
+        End Try
 
     End Sub
 
@@ -92,9 +95,12 @@ Public Class Connect
         System.Environment.CurrentDirectory = RootPath + "\Program Files\Lao Standardization"
         'Execute the programs
         Path = RootPath + "\Program Files\Lao Standardization"
-        Shell(Path + "\wordDictionary.exe", vbNormalFocus, False)
-        'Reset Product Path
-        System.Environment.CurrentDirectory = OrigPath
+        Try
+            Shell(Path + "\wordDictionary.exe", vbNormalFocus, False)
+        Finally
+            'Reset Product Path
+            System.Environment.CurrentDirectory = OrigPath
+        End Try
 
     End Sub
 
@@ -113,9 +119,12 @@ Public Class Connect
         System.Environment.CurrentDirectory = RootPath + "\Program Files\Lao Standardization"
         'Execute the programs
         Path = RootPath + "\Program Files\Lao Standardization"
-        Shell(Path + "\ExcelDictionary.exe", vbNormalFocus, False)
-        'Reset Product Path
-        System.Environment.CurrentDirectory = OrigPath
+        Try
+            Shell(Path + "\ExcelDictionary.exe", vbNormalFocus, False)
+        Finally
+            'Reset Product Path
+            System.Environment.CurrentDirectory = OrigPath
+        End Try
 
     End Sub
 
@@ -134,9 +143,12 @@ Public Class Connect
         System.Environment.CurrentDirectory = RootPath + "\Program Files\Lao Standardization"
         'Execute the programs
         Path = RootPath + "\Program Files\Lao Standardization"
-        Shell(Path + "\PowerPointConversion.exe", vbNormalFocus, False)
-        'Reset Product Path
-        System.Environment.CurrentDirectory = OrigPath
+        Try
+            Shell(Path + "\PowerPointConversion.exe", vbNormalFocus, False)
+        Finally
+            'Reset Product Path
+            System.Environment.CurrentDirectory = OrigPath
+        End Try
 
     End Sub
 
@@ -155,9 +167,12 @@ Public Class Connect
         System.Environment.CurrentDirectory = RootPath + "\Program Files\Lao Standardization"
         'Execute the programs
         Path = RootPath + "\Program Files\Lao Standardization"
-        Shell(Path + "\wordConversion.exe", vbNormalFocus, False)
-        'Reset Product Path
-        System.Environment.CurrentDirectory = OrigPath
+        Try
+            Shell(Path + "\wordConversion.exe", vbNormalFocus, False)
+        Finally
+            'Reset Product Path
+            System.Environment.CurrentDirectory = OrigPath
+        End Try
 
     End Sub
 
@@ -176,9 +191,12 @@ Public Class Connect
         System.Environment.CurrentDirectory = RootPath + "\Program Files\Lao Standardization"
         'Execute the programs
         Path = RootPath + "\Program Files\Lao Standardization"
-        Shell(Path + "\ExcelConversion.exe", vbNormalFocus, False)
-        'Reset Product Path
-        System.Environment.CurrentDirectory = OrigPath
+        Try
+            Shell(Path + "\ExcelConversion.exe", vbNormalFocus, False)
+        Finally
+            'Reset Product Path
+            System.Environment.CurrentDirectory = OrigPath
+        End Try
 
     End Sub
 
@@ -197,9 +215,12 @@ Public Class Connect
         System.Environment.CurrentDirectory = RootPath + "\Program Files\Lao Standardization"
         'Execute the programs
         Path = RootPath + "\Program Files\Lao Standardization"
-        Shell(Path + "\LineBreakPP.exe", vbNormalFocus, False)
-        'Reset Product Path
-        System.Environment.CurrentDirectory = OrigPath
+        Try
+            Shell(Path + "\LineBreakPP.exe", vbNormalFocus, False)
+        Finally
+            'Reset Product Path
+            System.Environment.CurrentDirectory = OrigPath
+        End Try
 
     End Sub
 
@@ -218,9 +239,12 @@ Public Class Connect
         System.Environment.CurrentDirectory = RootPath + "\Program Files\Lao Standardization"
         'Execute the programs
         Path = RootPath + "\Program Files\Lao Standardization"
-        Shell(Path + "\LineBreakingWORD.exe", vbNormalFocus, False)
-        'Reset Product Path
-        System.Environment.CurrentDirectory = OrigPath
+        Try
+            Shell(Path + "\LineBreakingWORD.exe", vbNormalFocus, False)
+        Finally
+            'Reset Product Path
+            System.Environment.CurrentDirectory = OrigPath
+        End Try
     End Sub
 
     ''' <summary>
@@ -238,9 +262,12 @@ Public Class Connect
         System.Environment.CurrentDirectory = RootPath + "\Program Files\Lao Standardization"
         'Execute the programs
         Path = RootPath + "\Program Files\Lao Standardization"
-        Shell(Path + "\SpellChecker.exe", vbNormalFocus, False)
-        'Reset Product Path
-        System.Environment.CurrentDirectory = OrigPath
+        Try
+            Shell(Path + "\SpellChecker.exe", vbNormalFocus, False)
+        Finally
+            'Reset Product Path
+            System.Environment.CurrentDirectory = OrigPath
+        End Try
     End Sub
 
     ''' <summary>
@@ -258,9 +285,12 @@ Public Class Connect
         System.Environment.CurrentDirectory = RootPath + "\Program Files\Lao Standardization"
         'Execute the programs
         Path = RootPath + "\Program Files\Lao Standardization"
-        Shell(Path + "\WordCollation.exe", vbNormalFocus, False)
-        'Reset Product Path
-        System.Environment.CurrentDirectory = OrigPath
+        Try
+            Shell(Path + "\WordCollation.exe", vbNormalFocus, False)
+        Finally
+            'Reset Product Path
+            System.Environment.CurrentDirectory = OrigPath
+        End Try
     End Sub
 
     ''' <summary>
@@ -278,9 +308,12 @@ Public Class Connect
         System.Environment.CurrentDirectory = RootPath + "\Program Files\Lao Standardization"
         'Execute the programs
         Path = RootPath + "\Program Files\Lao Standardization"
-        Shell(Path + "\ExcelCollation.exe", vbNormalFocus, False)
-        'Reset Product Path
-        System.Environment.CurrentDirectory = OrigPath
+        Try
+            Shell(Path + "\ExcelCollation.exe", vbNormalFocus, False)
+        Finally
+            'Reset Product Path
+            System.Environment.CurrentDirectory = OrigPath
+        End Try
     End Sub
 
     ''' <summary>
