@@ -23,7 +23,7 @@ namespace VsMacroHierarchyLib
             // A failing HRESULT, such as an unsupported interface, surfaces as a COMException, and
             // the fields below stay unset.
             m_ConnectionPointContainer.FindConnectionPoint(ref tmp, out pICP);
-            m_ConnectionPoint = (global::System.Runtime.InteropServices.ComTypes.IConnectionPoint)pICP;
+            m_ConnectionPoint = pICP;
             m_aEventSinkHelpers = new global::System.Collections.ArrayList();
         }
 
@@ -57,7 +57,7 @@ namespace VsMacroHierarchyLib
             global::System.Runtime.InteropServices.ComTypes.IConnectionPoint pICP = null;
             global::System.Guid tmp = new global::System.Guid(new byte[] { 0xF8, 0xE1, 0x4D, 0x52, 0x2B, 0x4A, 0xB4, 0x44, 0x80, 0x9F, 0xC9, 0xAB, 0xBD, 0xAD, 0x44, 0x62 });
             m_ConnectionPointContainer.FindConnectionPoint(ref tmp, out pICP);
-            m_ConnectionPoint = (global::System.Runtime.InteropServices.ComTypes.IConnectionPoint)pICP;
+            m_ConnectionPoint = pICP;
             m_aEventSinkHelpers = new global::System.Collections.ArrayList();
         }
 
