@@ -19,10 +19,10 @@ namespace VsMacroHierarchyLib
             // The array must hold exactly 16 bytes. The Guid(byte[]) constructor reads the first
             // three fields little-endian, so reordering bytes changes the IID passed to
             // FindConnectionPoint.
-            global::System.Guid tmp = new global::System.Guid(new byte[] { 0x5D, 0x72, 0x59, 0x4B, 0xC6, 0x5F, 0x37, 0x41, 0x8B, 0x04, 0x6B, 0x93, 0xFD, 0x27, 0x17, 0xE0 });
+            global::System.Guid iid = new global::System.Guid(new byte[] { 0x5D, 0x72, 0x59, 0x4B, 0xC6, 0x5F, 0x37, 0x41, 0x8B, 0x04, 0x6B, 0x93, 0xFD, 0x27, 0x17, 0xE0 });
             // A failing HRESULT, such as an unsupported interface, surfaces as a COMException, and
             // the fields below stay unset.
-            m_ConnectionPointContainer.FindConnectionPoint(ref tmp, out pICP);
+            m_ConnectionPointContainer.FindConnectionPoint(ref iid, out pICP);
             m_ConnectionPoint = pICP;
             m_aEventSinkHelpers = new global::System.Collections.ArrayList();
         }
@@ -55,8 +55,8 @@ namespace VsMacroHierarchyLib
         void Init()
         {
             global::System.Runtime.InteropServices.ComTypes.IConnectionPoint pICP = null;
-            global::System.Guid tmp = new global::System.Guid(new byte[] { 0xF8, 0xE1, 0x4D, 0x52, 0x2B, 0x4A, 0xB4, 0x44, 0x80, 0x9F, 0xC9, 0xAB, 0xBD, 0xAD, 0x44, 0x62 });
-            m_ConnectionPointContainer.FindConnectionPoint(ref tmp, out pICP);
+            global::System.Guid iid = new global::System.Guid(new byte[] { 0xF8, 0xE1, 0x4D, 0x52, 0x2B, 0x4A, 0xB4, 0x44, 0x80, 0x9F, 0xC9, 0xAB, 0xBD, 0xAD, 0x44, 0x62 });
+            m_ConnectionPointContainer.FindConnectionPoint(ref iid, out pICP);
             m_ConnectionPoint = pICP;
             m_aEventSinkHelpers = new global::System.Collections.ArrayList();
         }
