@@ -26,7 +26,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub SB_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles SB.KeyDown
+    Private Sub SB_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles SB.KeyDown
         If e.KeyValue = 13 Then
             searchWord()
         ElseIf e.KeyValue = 27 Then
