@@ -27,9 +27,9 @@ Public Class Form1
     End Sub
 
     Private Sub SB_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles SB.KeyDown
-        If e.KeyValue = 13 Then
+        If e.KeyValue = Keys.Enter Then
             searchWord()
-        ElseIf e.KeyValue = 27 Then
+        ElseIf e.KeyValue = Keys.Escape Then
             Me.Close()
         End If
     End Sub
