@@ -35,27 +35,27 @@ Public Class Form1
     End Sub
 
     Private Sub searchWord()
-        Dim temp As String
+        Dim word As String
         ' Zero-width spaces are removed before trimming so a word copied with them still matches
         ' the stored entry.
-        temp = SB.Text.Replace(ChrW(&H200B), "")
-        temp = temp.Trim()
+        word = SB.Text.Replace(ChrW(&H200B), "")
+        word = word.Trim()
         Dim i As Integer
-        Dim y As Integer
-        If temp <> "" Then
-            SB.Text = temp
+        Dim rowCount As Integer
+        If word <> "" Then
+            SB.Text = word
 
             transText.Text = ""
             Try
                 ' Only the first character picks the table, so mixed input follows its first
                 ' letter.
-                If isLao(AscW(temp(0))) Then
+                If isLao(AscW(word(0))) Then
 
                     strSQL = "select * from LaoEng where LaoWord=?"
-                    wordParam = temp
+                    wordParam = word
                     dataSet = selectQuery("LaoEng")
 
-                    y = dataSet.Tables(0).Rows.Count
+                    rowCount = dataSet.Tables(0).Rows.Count
 
                     i = 1
                     For Each dRow In dataSet.Tables(0).Rows
@@ -78,10 +78,10 @@ Public Class Form1
                     Next
                 Else
                     strSQL = "select * from EngLao where EngWord=?"
-                    wordParam = temp
+                    wordParam = word
                     dataSet = selectQuery("EngLao")
 
-                    y = dataSet.Tables(0).Rows.Count
+                    rowCount = dataSet.Tables(0).Rows.Count
 
                     i = 1
                     For Each dRow In dataSet.Tables(0).Rows
@@ -105,9 +105,8 @@ Public Class Form1
                 End If
 
 
-                ' y holds the row count of the query just run; zero rows replaces the output with
-                ' the message.
-                If y = 0 Then
+                ' With no rows from the query just run, the message replaces the output.
+                If rowCount = 0 Then
                     transText.Text = "Could not find"
                 End If
             Catch ex As System.Exception
