@@ -175,16 +175,16 @@ Public Class Form1
 
     End Sub
     Function selectQuery(ByVal table As String) As DataSet
-        Dim ptrCmd As New OleDbCommand(strSQL, oledbCon)
+        Dim cmd As New OleDbCommand(strSQL, oledbCon)
         ' Jet binds "?" parameters by position, so the name given is not used. The field is
         ' cleared after use so a later query is not bound to an old word.
         If wordParam IsNot Nothing Then
-            ptrCmd.Parameters.AddWithValue("?", wordParam)
+            cmd.Parameters.AddWithValue("?", wordParam)
             wordParam = Nothing
         End If
 
 
-        dataAdapter = New OleDbDataAdapter(ptrCmd)
+        dataAdapter = New OleDbDataAdapter(cmd)
 
         dataSet = New DataSet
 
