@@ -23,9 +23,9 @@ Public Class LaoConversion
 
 	Private Sub LoadFontMap(ByVal mapfile As String)
 		Dim lao_char As Integer = 0
-		Dim fontmap, unicodemap As Integer
-		fontmap = 0
-		unicodemap = 0
+		Dim colon_pos, plus_pos As Integer
+		colon_pos = 0
+		plus_pos = 0
 
 		Dim shift_cp As Integer = 0
 
@@ -45,16 +45,16 @@ Public Class LaoConversion
 				' A fresh array is needed per line, or every hash entry would share one array. The
 				' second slot stays 0 when there is no "+".
 				ReDim mapping_data(1)
-				fontmap = line.IndexOf(":")
-				cp = line.Substring(0, fontmap)
+				colon_pos = line.IndexOf(":")
+				cp = line.Substring(0, colon_pos)
 				lao_char = Convert.ToInt32(cp, 16)
-				line = line.Substring(fontmap + 1)
+				line = line.Substring(colon_pos + 1)
 				If line <> "" Then
-					unicodemap = line.IndexOf("+")
-					If unicodemap <> -1 Then
-						cp = line.Substring(0, unicodemap)
+					plus_pos = line.IndexOf("+")
+					If plus_pos <> -1 Then
+						cp = line.Substring(0, plus_pos)
 						mapping_data(0) = Convert.ToInt32(cp, 16)
-						line = line.Substring(unicodemap + 1)
+						line = line.Substring(plus_pos + 1)
 						mapping_data(1) = Convert.ToInt32(line, 16)
 					Else
 						mapping_data(0) = Convert.ToInt32(line, 16)
@@ -74,21 +74,21 @@ Public Class LaoConversion
 			shift_cp = 7000
 			lines = File.ReadAllLines(mapfile)
 			For Each line In lines
-				fontmap = line.IndexOf(":")
-				cp = line.Substring(0, fontmap)
+				colon_pos = line.IndexOf(":")
+				cp = line.Substring(0, colon_pos)
 				lao_char = Convert.ToInt32(cp, 16)
 				' Codes of 8000 and above move down by 7000 to fit the 2001-row table, e.g. 8001
 				' goes to row 1001.
 				If lao_char >= 8000 Then
 					lao_char -= shift_cp
 				End If
-				line = line.Substring(fontmap + 1)
+				line = line.Substring(colon_pos + 1)
 				If line <> "" Then
-					unicodemap = line.IndexOf("+")
-					If unicodemap <> -1 Then
-						cp = line.Substring(0, unicodemap)
+					plus_pos = line.IndexOf("+")
+					If plus_pos <> -1 Then
+						cp = line.Substring(0, plus_pos)
 						mappingdata(lao_char, 0) = Convert.ToInt32(cp, 16)
-						line = line.Substring(unicodemap + 1)
+						line = line.Substring(plus_pos + 1)
 						mappingdata(lao_char, 1) = Convert.ToInt32(line, 16)
 					Else
 						mappingdata(lao_char, 0) = Convert.ToInt32(line, 16)
