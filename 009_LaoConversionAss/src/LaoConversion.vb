@@ -140,10 +140,10 @@ Public Class LaoConversion
 			End While
 		Else
 			' TLC fonts
-			Dim mapdata2 As Integer(,)
+			Dim map_array As Integer(,)
 
 			shift_cp = 7000
-			mapdata2 = CType(obj, Integer(,))
+			map_array = CType(obj, Integer(,))
 
 			i = 0
 			While i < input.Length
@@ -154,10 +154,10 @@ Public Class LaoConversion
 				End If
 				' A code outside the table or a zero first slot means no mapping, so the character
 				' passes through unchanged.
-				If lao_char <= mapdata2.GetUpperBound(0) AndAlso mapdata2(lao_char, 0) <> 0 Then
-					uc_string &= ChrW(mapdata2(lao_char, 0))
-					If mapdata2(lao_char, 1) <> 0 Then
-						uc_string &= ChrW(mapdata2(lao_char, 1))
+				If lao_char <= map_array.GetUpperBound(0) AndAlso map_array(lao_char, 0) <> 0 Then
+					uc_string &= ChrW(map_array(lao_char, 0))
+					If map_array(lao_char, 1) <> 0 Then
+						uc_string &= ChrW(map_array(lao_char, 1))
 					End If
 				Else
 					uc_string &= input.Chars(i)
