@@ -376,7 +376,7 @@ Friend Class Line_Break
 
         Dim reCountLoop As Integer
         Dim b As Integer
-        Dim IsTemp As Integer
+        Dim runStart As Integer
         For reCountLoop = 0 To list.Length - 1
 
 
@@ -386,7 +386,7 @@ Friend Class Line_Break
                list(reCountLoop).pb(0) = 54 Or list(reCountLoop).pb(0) >= 11 _
                 And list(reCountLoop).pb(0) <= 17 Or list(reCountLoop).pb(0) = 23 Or _
                list(reCountLoop).pb(0) = 31 Then
-                IsTemp = reCountLoop
+                runStart = reCountLoop
                 While list(reCountLoop).pb(0) Mod 10 <> 0 And list(reCountLoop).pb(1) Mod 10 <> 0 And _
                  list(reCountLoop).pb(2) Mod 10 <> 0 And list(reCountLoop).pb(3) Mod 10 <> 0 And _
                  list(reCountLoop).pb(0) <> 32 And list(reCountLoop).pb(0) <> 33 And list(reCountLoop).pb(0) <> 41 And _
@@ -396,9 +396,9 @@ Friend Class Line_Break
                 End While
                 ' reCountLoop now points at the stopper, and Next moves past it, so the stopper is
                 ' never tested as the start of a run. When the While did not advance, b - 1 is
-                ' below IsTemp and bubbleSort does nothing.
+                ' below runStart and bubbleSort does nothing.
                 b = reCountLoop
-                bubbleSort(IsTemp, b - 1)
+                bubbleSort(runStart, b - 1)
 
             End If
 
@@ -1709,26 +1709,26 @@ Friend Class Line_Break
             End If
 
             start += 1
-            Dim tempLoop As Integer
+            Dim lookAhead As Integer
             ' An entry classed both 52 and pb(2) = 21 is taken as the 52 mark only when another
             ' vowel follows. That is a further 21 (after at most one 54) with a 55 after it, or a
             ' 23 or pb(1) = 22. Otherwise it is left to be matched as the 21 vowel below. A 52
             ' without pb(2) = 21 is always consumed.
             If list(start).pb(0) = 52 Or list(start).pb(1) = 52 Then
-                tempLoop = start
-                If list(tempLoop).pb(2) = 21 Then
-                    If list(tempLoop + 1).pb(0) = 54 Then
-                        tempLoop += 1
+                lookAhead = start
+                If list(lookAhead).pb(2) = 21 Then
+                    If list(lookAhead + 1).pb(0) = 54 Then
+                        lookAhead += 1
                     End If
-                    If list(tempLoop + 1).pb(2) = 21 Then
-                        If list(tempLoop + 2).pb(1) = 55 Or list(tempLoop + 2).pb(2) = 55 Or _
-                                list(tempLoop + 2).pb(3) = 55 Then
+                    If list(lookAhead + 1).pb(2) = 21 Then
+                        If list(lookAhead + 2).pb(1) = 55 Or list(lookAhead + 2).pb(2) = 55 Or _
+                                list(lookAhead + 2).pb(3) = 55 Then
                             If collBit = 1 Then
                                 list(start).w = 2
                             End If
                             start += 1
                         End If
-                    ElseIf list(tempLoop + 1).pb(0) = 23 Or list(tempLoop + 1).pb(1) = 22 Then
+                    ElseIf list(lookAhead + 1).pb(0) = 23 Or list(lookAhead + 1).pb(1) = 22 Then
                         If collBit = 1 Then
                             list(start).w = 2
                         End If
@@ -2022,24 +2022,24 @@ Friend Class Line_Break
     ''' </summary>
     Private Sub testConditions()
         Dim found As Integer
-        Dim A As Integer
+        Dim bestPattern As Integer
         Dim tempStart As Integer = 0
         Dim putAhead As Integer
         Dim putAheadFlag As Integer
         Dim start As Integer = 0
-        Dim placeCopy As Integer
+        Dim lastOFlag As Integer
 
         putAhead = 0
         putAheadFlag = 0
         found = 0
-        placeCopy = 0
+        lastOFlag = 0
 
         ' list.Length - 2 is the number of real entries, because filterInput adds two spare
         ' entries at the end.
         While start < list.Length - 2
 
             putAhead = 0
-            A = 0
+            bestPattern = 0
             tempStart = start
             putAheadFlag = 0
             ' Every pattern is tried from the same tempStart with collBit 0. A pattern becomes the
@@ -2049,11 +2049,11 @@ Friend Class Line_Break
             If conditionOne(start, putAheadFlag, 0) = 1 Then
                 If start - 1 >= putAhead Then
                     putAhead = start - 1
-                    ' placeCopy keeps the accepted pattern's oFlag for the move-back rule.
+                    ' lastOFlag keeps the accepted pattern's oFlag for the move-back rule.
                     ' putAheadFlag is cleared so the next accepted pattern starts from 0.
-                    placeCopy = putAheadFlag
+                    lastOFlag = putAheadFlag
                     putAheadFlag = 0
-                    A = 1
+                    bestPattern = 1
                 End If
             End If
 
@@ -2065,9 +2065,9 @@ Friend Class Line_Break
             If conditionTwo(start, putAheadFlag, 0) = 1 Then
                 If start - 1 >= putAhead Then
                     putAhead = start - 1
-                    placeCopy = putAheadFlag
+                    lastOFlag = putAheadFlag
                     putAheadFlag = 0
-                    A = 2
+                    bestPattern = 2
                 End If
             End If
 
@@ -2078,9 +2078,9 @@ Friend Class Line_Break
             If conditionThree(start, putAheadFlag, 0) = 1 Then
                 If start - 1 >= putAhead Then
                     putAhead = start - 1
-                    placeCopy = putAheadFlag
+                    lastOFlag = putAheadFlag
                     putAheadFlag = 0
-                    A = 3
+                    bestPattern = 3
                 End If
             End If
 
@@ -2090,9 +2090,9 @@ Friend Class Line_Break
             If conditionFour(start, putAheadFlag, 0) = 1 Then
                 If start - 1 >= putAhead Then
                     putAhead = start - 1
-                    placeCopy = putAheadFlag
+                    lastOFlag = putAheadFlag
                     putAheadFlag = 0
-                    A = 4
+                    bestPattern = 4
                 End If
             End If
 
@@ -2103,9 +2103,9 @@ Friend Class Line_Break
             If conditionFive(start, putAheadFlag, 0) = 1 Then
                 If start - 1 >= putAhead Then
                     putAhead = start - 1
-                    placeCopy = putAheadFlag
+                    lastOFlag = putAheadFlag
                     putAheadFlag = 0
-                    A = 5
+                    bestPattern = 5
                 End If
             End If
 
@@ -2116,9 +2116,9 @@ Friend Class Line_Break
             If conditionSix(start, putAheadFlag, 0) = 1 Then
                 If start - 1 >= putAhead Then
                     putAhead = start - 1
-                    placeCopy = putAheadFlag
+                    lastOFlag = putAheadFlag
                     putAheadFlag = 0
-                    A = 6
+                    bestPattern = 6
                 End If
             End If
 
@@ -2129,9 +2129,9 @@ Friend Class Line_Break
             If conditionSeven(start, putAheadFlag, 0) = 1 Then
                 If start - 1 >= putAhead Then
                     putAhead = start - 1
-                    placeCopy = putAheadFlag
+                    lastOFlag = putAheadFlag
                     putAheadFlag = 0
-                    A = 7
+                    bestPattern = 7
                 End If
             End If
 
@@ -2141,9 +2141,9 @@ Friend Class Line_Break
             If conditionEight(start, putAheadFlag, 0) = 1 Then
                 If start - 1 >= putAhead Then
                     putAhead = start - 1
-                    placeCopy = putAheadFlag
+                    lastOFlag = putAheadFlag
                     putAheadFlag = 0
-                    A = 8
+                    bestPattern = 8
                 End If
             End If
 
@@ -2153,9 +2153,9 @@ Friend Class Line_Break
             If conditionNine(start, putAheadFlag, 0) = 1 Then
                 If start - 1 >= putAhead Then
                     putAhead = start - 1
-                    placeCopy = putAheadFlag
+                    lastOFlag = putAheadFlag
                     putAheadFlag = 0
-                    A = 9
+                    bestPattern = 9
                 End If
             End If
 
@@ -2166,9 +2166,9 @@ Friend Class Line_Break
             If conditionTen(start, putAheadFlag, 0) = 1 Then
                 If start - 1 >= putAhead Then
                     putAhead = start - 1
-                    placeCopy = putAheadFlag
+                    lastOFlag = putAheadFlag
                     putAheadFlag = 0
-                    A = 10
+                    bestPattern = 10
 
                 End If
             End If
@@ -2179,9 +2179,9 @@ Friend Class Line_Break
             If conditionEleven(start, putAheadFlag, 0) = 1 Then
                 If start - 1 >= putAhead Then
                     putAhead = start - 1
-                    placeCopy = putAheadFlag
+                    lastOFlag = putAheadFlag
                     putAheadFlag = 0
-                    A = 11
+                    bestPattern = 11
                 End If
             End If
 
@@ -2191,9 +2191,9 @@ Friend Class Line_Break
             If conditionTwelve(start, putAheadFlag, 0) = 1 Then
                 If start - 1 >= putAhead Then
                     putAhead = start - 1
-                    placeCopy = putAheadFlag
+                    lastOFlag = putAheadFlag
                     putAheadFlag = 0
-                    A = 12
+                    bestPattern = 12
                 End If
             End If
 
@@ -2203,9 +2203,9 @@ Friend Class Line_Break
             If conditionThirteen(start, putAheadFlag, 0) = 1 Then
                 If start - 1 >= putAhead Then
                     putAhead = start - 1
-                    placeCopy = putAheadFlag
+                    lastOFlag = putAheadFlag
                     putAheadFlag = 0
-                    A = 13
+                    bestPattern = 13
                 End If
             End If
 
@@ -2217,9 +2217,9 @@ Friend Class Line_Break
             If conditionFourteen(start, putAheadFlag, 0) = 1 Then
                 If start - 1 >= putAhead Then
                     putAhead = start - 1
-                    placeCopy = putAheadFlag
+                    lastOFlag = putAheadFlag
                     putAheadFlag = 0
-                    A = 14
+                    bestPattern = 14
                 End If
             End If
 
@@ -2229,9 +2229,9 @@ Friend Class Line_Break
             If conditionFifteen(start, putAheadFlag, 0) = 1 Then
                 If start - 1 >= putAhead Then
                     putAhead = start - 1
-                    placeCopy = putAheadFlag
+                    lastOFlag = putAheadFlag
                     putAheadFlag = 0
-                    A = 15
+                    bestPattern = 15
                 End If
             End If
 
@@ -2243,11 +2243,11 @@ Friend Class Line_Break
             If putAhead = 0 Then
 
                 If found = 0 Then
-                    ' placeCopy = 1 means the last syllable took trailing marks. Then an unmatched
+                    ' lastOFlag = 1 means the last syllable took trailing marks. Then an unmatched
                     ' entry moves the break back by one: the entry at start - 1 loses its break
                     ' and the one before it gets it. Matching restarts there, so the last trailing
                     ' mark becomes the start of the next attempt.
-                    If placeCopy = 1 Then
+                    If lastOFlag = 1 Then
                         found = 1
 
                         start = start - 1
@@ -2297,35 +2297,35 @@ Friend Class Line_Break
                 ' The winning pattern is run again with collBit 1 so that only it writes collation
                 ' weights into w. The trial runs above all pass 0, so losing patterns leave w
                 ' untouched. This run advances start, but start is set again from putAhead below.
-                If A = 1 Then
+                If bestPattern = 1 Then
                     conditionOne(start, putAheadFlag, 1)
-                ElseIf A = 2 Then
+                ElseIf bestPattern = 2 Then
                     conditionTwo(start, putAheadFlag, 1)
-                ElseIf A = 3 Then
+                ElseIf bestPattern = 3 Then
                     conditionThree(start, putAheadFlag, 1)
-                ElseIf A = 4 Then
+                ElseIf bestPattern = 4 Then
                     conditionFour(start, putAheadFlag, 1)
-                ElseIf A = 5 Then
+                ElseIf bestPattern = 5 Then
                     conditionFive(start, putAheadFlag, 1)
-                ElseIf A = 6 Then
+                ElseIf bestPattern = 6 Then
                     conditionSix(start, putAheadFlag, 1)
-                ElseIf A = 7 Then
+                ElseIf bestPattern = 7 Then
                     conditionSeven(start, putAheadFlag, 1)
-                ElseIf A = 8 Then
+                ElseIf bestPattern = 8 Then
                     conditionEight(start, putAheadFlag, 1)
-                ElseIf A = 9 Then
+                ElseIf bestPattern = 9 Then
                     conditionNine(start, putAheadFlag, 1)
-                ElseIf A = 10 Then
+                ElseIf bestPattern = 10 Then
                     conditionTen(start, putAheadFlag, 1)
-                ElseIf A = 11 Then
+                ElseIf bestPattern = 11 Then
                     conditionEleven(start, putAheadFlag, 1)
-                ElseIf A = 12 Then
+                ElseIf bestPattern = 12 Then
                     conditionTwelve(start, putAheadFlag, 1)
-                ElseIf A = 13 Then
+                ElseIf bestPattern = 13 Then
                     conditionThirteen(start, putAheadFlag, 1)
-                ElseIf A = 14 Then
+                ElseIf bestPattern = 14 Then
                     conditionFourteen(start, putAheadFlag, 1)
-                ElseIf A = 15 Then
+                ElseIf bestPattern = 15 Then
                     conditionFifteen(start, putAheadFlag, 1)
                 End If
                 ' Resume right after the matched syllable; found = 0 lets the next unmatched entry
@@ -2360,14 +2360,14 @@ Friend Class Line_Break
     ''' </summary>
     Private Sub writeFile()
         Dim i As Integer
-        Dim tempA As New IO.FileStream("c:\file.txt", IO.FileMode.Append, IO.FileAccess.Write)
+        Dim outFile As New IO.FileStream("c:\file.txt", IO.FileMode.Append, IO.FileAccess.Write)
         Dim byte1 As Byte = 0
         Dim byte2 As Byte = 0
 
         ' &HFF &HFE is the UTF-16 little-endian byte order mark. It is written on every call, even
         ' when the file already has content.
-        tempA.WriteByte(&HFF)
-        tempA.WriteByte(&HFE)
+        outFile.WriteByte(&HFF)
+        outFile.WriteByte(&HFE)
         For i = 0 To input.Length - 3
 
             Try
@@ -2392,22 +2392,22 @@ Friend Class Line_Break
                     End While
 
                 End If
-                tempA.WriteByte(byte1)
-                tempA.WriteByte(byte2)
+                outFile.WriteByte(byte1)
+                outFile.WriteByte(byte2)
                 If input(i).b = 1 Then
 
-                    tempA.WriteByte(&H20)
-                    tempA.WriteByte(&H0)
+                    outFile.WriteByte(&H20)
+                    outFile.WriteByte(&H0)
 
                 End If
             Catch e As OverflowException
             End Try
         Next
-        tempA.WriteByte(&HD)
-        tempA.WriteByte(&H0)
-        tempA.WriteByte(&HA)
-        tempA.WriteByte(&H0)
-        tempA.Close()
+        outFile.WriteByte(&HD)
+        outFile.WriteByte(&H0)
+        outFile.WriteByte(&HA)
+        outFile.WriteByte(&H0)
+        outFile.Close()
     End Sub
 
 End Class
