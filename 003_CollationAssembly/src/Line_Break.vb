@@ -375,7 +375,6 @@ Friend Class Line_Break
 
 
         Dim reCountLoop As Integer
-        Dim b As Integer
         Dim runStart As Integer
         For reCountLoop = 0 To list.Length - 1
 
@@ -395,10 +394,9 @@ Friend Class Line_Break
                     reCountLoop += 1
                 End While
                 ' reCountLoop now points at the stopper, and Next moves past it, so the stopper is
-                ' never tested as the start of a run. When the While did not advance, b - 1 is
-                ' below runStart and bubbleSort does nothing.
-                b = reCountLoop
-                bubbleSort(runStart, b - 1)
+                ' never tested as the start of a run. When the While did not advance,
+                ' reCountLoop - 1 is below runStart and bubbleSort does nothing.
+                bubbleSort(runStart, reCountLoop - 1)
 
             End If
 
