@@ -49,17 +49,17 @@ Public Class Form1
 
     Private Sub SortBtn_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SortBtn.Click
 
-        Dim config, i As Integer
+        Dim sortColumn, i As Integer
 
         Dim Ind() As Integer
         Dim el(myRange.Rows.Count - 1) As String
         Dim lCollate As New CollationAssembly.LaoCollation
 
-        config = ComboBox1.SelectedIndex + 1
+        sortColumn = ComboBox1.SelectedIndex + 1
 
         For i = 0 To myRange.Rows.Count - 1
             ' Concatenating with "" turns an empty cell into an empty string.
-            el(i) = "" & myRange.Cells(i + 1, config).value
+            el(i) = "" & myRange.Cells(i + 1, sortColumn).value
         Next
 
         If RadioButton1.Checked = True Then
