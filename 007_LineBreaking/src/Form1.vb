@@ -110,8 +110,6 @@ Public Class Form1
                             End If
                         End If
 
-                        Dim wtext As String = rng.Text
-
                         If rng.Text <> "" Then
                             ' Ranges holding inline shapes are never rewritten, and neither is
                             ' text of one character.
