@@ -218,7 +218,7 @@ NextColIteration:
     ''' Returns how many characters from parIndexFrom share its mapped font, raw font name, colour,
     ''' bold, italic and underline.
     ''' </summary>
-    Public Function SLength(ByVal parText As Excel.Range, ByVal parIndexFrom As Integer) As Integer
+    Public Function SLength(ByVal parCell As Excel.Range, ByVal parIndexFrom As Integer) As Integer
         Dim cIdx As Integer
         Dim cLen As Integer
         Dim cOrigColor As Integer
@@ -235,20 +235,20 @@ NextColIteration:
 
         Try
 
-            cOrigColor = CInt(parText.Characters(parIndexFrom, 1).Font.Color)
-            cOrigbold(0) = CInt(parText.Characters(parIndexFrom, 1).Font.Bold)
-            cOrigbold(1) = CInt(parText.Characters(parIndexFrom, 1).Font.Italic)
-            cOrigbold(2) = CInt(parText.Characters(parIndexFrom, 1).Font.Underline)
+            cOrigColor = CInt(parCell.Characters(parIndexFrom, 1).Font.Color)
+            cOrigbold(0) = CInt(parCell.Characters(parIndexFrom, 1).Font.Bold)
+            cOrigbold(1) = CInt(parCell.Characters(parIndexFrom, 1).Font.Italic)
+            cOrigbold(2) = CInt(parCell.Characters(parIndexFrom, 1).Font.Underline)
 
             cIdx = parIndexFrom
 
             ' The last character is always a run of one.
-            If (cIdx = parText.Characters.Count) Then
+            If (cIdx = parCell.Characters.Count) Then
                 cLen = 1
                 GoTo Rtn
             End If
 
-            ch = parText.Characters(cIdx, 1)
+            ch = parCell.Characters(cIdx, 1)
 
             FontName = ch.Font.Name
 
@@ -258,11 +258,11 @@ NextColIteration:
 
                 cIdx += 1
 
-                Do While cIdx <= parText.Characters.Count
+                Do While cIdx <= parCell.Characters.Count
 
                     System.Windows.Forms.Application.DoEvents()
 
-                    ch = parText.Characters(cIdx, 1)
+                    ch = parCell.Characters(cIdx, 1)
 
                     If Not cFontName = GenerateFontName(ch.Font.Name) Then
                         ' The run ends before the first differing character: starting at 3 and
@@ -294,7 +294,7 @@ NextColIteration:
             End Try
 
             ' No break was found, so the run reaches the end: 10 characters from 4 gives 7.
-            cLen = parText.Characters.Count - parIndexFrom + 1
+            cLen = parCell.Characters.Count - parIndexFrom + 1
 
             '---------------------------------------------------------------------
 
