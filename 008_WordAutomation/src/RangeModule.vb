@@ -224,7 +224,7 @@ NextColIteration:
         Dim cOrigColor As Integer
         Dim cOrigItalic As Integer
         Dim cOrigUnderline As Integer
-        Dim cOrigbold(5) As Microsoft.Office.Core.MsoTriState
+        Dim cOrigStyle(5) As Microsoft.Office.Core.MsoTriState
 
         Dim FontName As String
         Dim cFontName As String
@@ -236,9 +236,9 @@ NextColIteration:
         Try
 
             cOrigColor = CInt(parCell.Characters(parIndexFrom, 1).Font.Color)
-            cOrigbold(0) = CInt(parCell.Characters(parIndexFrom, 1).Font.Bold)
-            cOrigbold(1) = CInt(parCell.Characters(parIndexFrom, 1).Font.Italic)
-            cOrigbold(2) = CInt(parCell.Characters(parIndexFrom, 1).Font.Underline)
+            cOrigStyle(0) = CInt(parCell.Characters(parIndexFrom, 1).Font.Bold)
+            cOrigStyle(1) = CInt(parCell.Characters(parIndexFrom, 1).Font.Italic)
+            cOrigStyle(2) = CInt(parCell.Characters(parIndexFrom, 1).Font.Underline)
 
             cIdx = parIndexFrom
 
@@ -272,9 +272,9 @@ NextColIteration:
                     End If
 
                     If cOrigColor <> ch.Font.Color _
-                    Or cOrigbold(0) <> ch.Font.Bold _
-                    Or cOrigbold(1) <> ch.Font.Italic _
-                    Or cOrigbold(2) <> ch.Font.Underline Then
+                    Or cOrigStyle(0) <> ch.Font.Bold _
+                    Or cOrigStyle(1) <> ch.Font.Italic _
+                    Or cOrigStyle(2) <> ch.Font.Underline Then
                         cLen = cIdx - parIndexFrom
                         GoTo Rtn
                     End If
