@@ -18,7 +18,7 @@ Module ShapeModule
     ''' directory.
     ''' </summary>
     Public Sub LoadFontList()
-        Dim reader As New StreamReader(("mapping\FontType.dat"))
+        Dim reader As New StreamReader("mapping\FontType.dat")
         Dim strLine As String
         Dim arr(3) As String
         Dim fp As FontProperties
