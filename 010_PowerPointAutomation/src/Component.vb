@@ -162,51 +162,51 @@ Module Component
         Dim pfontname As String
         Dim othername As String
         Dim pgroup As String
-        Dim pcolor(5) As Microsoft.Office.Core.MsoTriState
+        Dim pstyle(5) As Microsoft.Office.Core.MsoTriState
 
-        Dim pfsize As Integer
-        Dim linecount As Integer
+        Dim pfcolor As Integer
+        Dim charpos As Integer
 
         pfontname = pTextRange.Characters(pIndexFrom, 1).Font.Name
-        pfsize = pTextRange.Characters(pIndexFrom, 1).Font.Color.RGB
-        pcolor(0) = pTextRange.Characters(pIndexFrom, 1).Font.Bold
-        pcolor(1) = pTextRange.Characters(pIndexFrom, 1).Font.Italic
-        pcolor(2) = pTextRange.Characters(pIndexFrom, 1).Font.Underline
-        pcolor(3) = pTextRange.Characters(pIndexFrom, 1).Font.Superscript
-        pcolor(4) = pTextRange.Characters(pIndexFrom, 1).Font.Subscript
-        linecount = pIndexFrom
+        pfcolor = pTextRange.Characters(pIndexFrom, 1).Font.Color.RGB
+        pstyle(0) = pTextRange.Characters(pIndexFrom, 1).Font.Bold
+        pstyle(1) = pTextRange.Characters(pIndexFrom, 1).Font.Italic
+        pstyle(2) = pTextRange.Characters(pIndexFrom, 1).Font.Underline
+        pstyle(3) = pTextRange.Characters(pIndexFrom, 1).Font.Superscript
+        pstyle(4) = pTextRange.Characters(pIndexFrom, 1).Font.Subscript
+        charpos = pIndexFrom
         ' The last character is a run of one, so the loop below never reads past Length.
         If pIndexFrom = pTextRange.Length Then
             Return 1
         End If
         othername = pfontname
-        pgroup = generateFontName(pTextRange.Characters(linecount, 1).Font.Name)
-        linecount = pIndexFrom + 1
-        Do While linecount <= pTextRange.Length
-            ptext = pTextRange.Characters(linecount, 1)
+        pgroup = generateFontName(pTextRange.Characters(charpos, 1).Font.Name)
+        charpos = pIndexFrom + 1
+        Do While charpos <= pTextRange.Length
+            ptext = pTextRange.Characters(charpos, 1)
             If ptext.Text = vbCr Or _
             ptext.Text = vbTab Then
-                Return linecount - pIndexFrom
+                Return charpos - pIndexFrom
             End If
             ' Characters whose fonts map to different target fonts can't share one converted
             ' range.
             If generateFontName(ptext.Font.Name) <> pgroup Then
-                Return linecount - pIndexFrom
+                Return charpos - pIndexFrom
             End If
             If ptext.Font.Name <> othername Then
-                Return linecount - pIndexFrom
+                Return charpos - pIndexFrom
             End If
-            ' pfsize holds the first character's colour. Any change in colour, bold, italic,
+            ' pfcolor holds the first character's colour. Any change in colour, bold, italic,
             ' underline, superscript or subscript ends the run.
-            If ptext.Font.Color.RGB <> pfsize Or _
-            ptext.Font.Bold <> pcolor(0) Or _
-            ptext.Font.Italic <> pcolor(1) Or _
-            ptext.Font.Underline <> pcolor(2) Or _
-            ptext.Font.Superscript <> pcolor(3) Or _
-            ptext.Font.Subscript <> pcolor(4) Then
-                Return linecount - pIndexFrom
+            If ptext.Font.Color.RGB <> pfcolor Or _
+            ptext.Font.Bold <> pstyle(0) Or _
+            ptext.Font.Italic <> pstyle(1) Or _
+            ptext.Font.Underline <> pstyle(2) Or _
+            ptext.Font.Superscript <> pstyle(3) Or _
+            ptext.Font.Subscript <> pstyle(4) Then
+                Return charpos - pIndexFrom
             End If
-            linecount += 1
+            charpos += 1
             Application.DoEvents()
             If terminator Then Exit Function
         Loop
