@@ -14,7 +14,7 @@ Module Component
     Public hasActivePresentation As Boolean
     Public myApp As PowerPoint.Application
     Public myPresent As PowerPoint.Presentation
-    Public temp As String
+    Public trimmedFontName As String
     Public ConvertToUnicode As LaoConversionAss.LaoConversion
     Public strFSNonUnicode As String
     Public strFSUnicode As String
@@ -248,11 +248,11 @@ Module Component
         Dim checksize As Single
         checkfont = Microsoft.VisualBasic.Left(ptextrange.Characters(1, 1).Font.Name, 4)
         checksize = ptextrange.Characters(1, 1).Font.Size
-        temp = ptextrange.Characters(1, 1).Font.Name.Trim
-        If HSFontList.ContainsKey(temp) Then
+        trimmedFontName = ptextrange.Characters(1, 1).Font.Name.Trim
+        If HSFontList.ContainsKey(trimmedFontName) Then
             ' The first character's size is scaled by the factor from the list. For example, 18 pt
             ' with factor 1.2 gives 21.6 pt.
-            Return checksize * HSFontList.Item(temp).sizefactor
+            Return checksize * HSFontList.Item(trimmedFontName).sizefactor
         Else
             Return checksize
         End If
