@@ -129,7 +129,7 @@ Module Component
                 percent += increment
                 ' Assigning the Double rounds it to an Integer. With 3 slides the values are 333,
                 ' 667 and then 1000.
-                pForm.PBar.Value = percent / 1
+                pForm.PBar.Value = percent
                 Application.DoEvents()
                 If terminator Then Exit Sub
             Next
