@@ -288,32 +288,32 @@ Public Class Form1
         Dim iRgColor, i As Integer
         ' Slots 0 to 4 hold bold, italic, underline, superscript and subscript, in the order they
         ' are compared below.
-        Dim isBold(5) As Microsoft.Office.Core.MsoTriState
-        Dim lastText As String = pTextRange.Characters(pIndexFrom, 1).Font.Name
+        Dim fontFlags(5) As Microsoft.Office.Core.MsoTriState
+        Dim fontName As String = pTextRange.Characters(pIndexFrom, 1).Font.Name
 
         iRgColor = pTextRange.Characters(pIndexFrom, 1).Font.Color.RGB
-        isBold(0) = pTextRange.Characters(pIndexFrom, 1).Font.Bold
-        isBold(1) = pTextRange.Characters(pIndexFrom, 1).Font.Italic
-        isBold(2) = pTextRange.Characters(pIndexFrom, 1).Font.Underline
-        isBold(3) = pTextRange.Characters(pIndexFrom, 1).Font.Superscript
-        isBold(4) = pTextRange.Characters(pIndexFrom, 1).Font.Subscript
+        fontFlags(0) = pTextRange.Characters(pIndexFrom, 1).Font.Bold
+        fontFlags(1) = pTextRange.Characters(pIndexFrom, 1).Font.Italic
+        fontFlags(2) = pTextRange.Characters(pIndexFrom, 1).Font.Underline
+        fontFlags(3) = pTextRange.Characters(pIndexFrom, 1).Font.Superscript
+        fontFlags(4) = pTextRange.Characters(pIndexFrom, 1).Font.Subscript
         Dim pTrg As Microsoft.Office.Interop.PowerPoint.TextRange
         i = pIndexFrom
         ' On the last character there is nothing to compare, so the run is that one character.
         If pIndexFrom = pTextRange.Length Then
             Return 1
         End If
-        Dim fname As String = lastText
+        Dim fname As String = fontName
         i = pIndexFrom + 1
         While i <= pTextRange.Length
             pTrg = pTextRange.Characters(i, 1)
             If pTrg.Text = vbCrLf Or pTrg.Text = vbTab Or pTrg.Text = " " Then Return (i - pIndexFrom)
             If Not pTrg.Font.Color.RGB = iRgColor Or _
-            Not pTrg.Font.Bold = isBold(0) Or _
-            Not pTrg.Font.Italic = isBold(1) Or _
-            Not pTrg.Font.Underline = isBold(2) Or _
-            Not pTrg.Font.Superscript = isBold(3) Or _
-            Not pTrg.Font.Subscript = isBold(4) Then
+            Not pTrg.Font.Bold = fontFlags(0) Or _
+            Not pTrg.Font.Italic = fontFlags(1) Or _
+            Not pTrg.Font.Underline = fontFlags(2) Or _
+            Not pTrg.Font.Superscript = fontFlags(3) Or _
+            Not pTrg.Font.Subscript = fontFlags(4) Then
                 Return (i - pIndexFrom)
             End If
             i = i + 1
