@@ -303,7 +303,6 @@ Public Class Form1
         If pIndexFrom = pTextRange.Length Then
             Return 1
         End If
-        Dim fname As String = fontName
         i = pIndexFrom + 1
         While i <= pTextRange.Length
             pTrg = pTextRange.Characters(i, 1)
