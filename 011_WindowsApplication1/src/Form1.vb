@@ -100,7 +100,7 @@ Public Class Form1
             MsgBox("Line breaking process is canceled", MsgBoxStyle.OkOnly + MsgBoxStyle.Information)
             End
         End If
-        Dim pTRg As Microsoft.Office.Interop.PowerPoint.TextRange, lenGth, i, k, index, j As Integer
+        Dim pTRg As Microsoft.Office.Interop.PowerPoint.TextRange, length, i, k, index, j As Integer
         Dim isStylisted As Boolean = False
         Dim result As String
         Try
@@ -113,8 +113,8 @@ Public Class Form1
                 pshape.TextEffect.Text = linebreak.lineBreaking(pshape.TextEffect.Text)
             ElseIf pshape.HasTextFrame Then
                 i = 1
-                lenGth = pshape.TextFrame.TextRange.Length
-                While i <= lenGth
+                length = pshape.TextFrame.TextRange.Length
+                While i <= length
                     pTRg = pshape.TextFrame.TextRange.Characters(i, 1)
 
                     If isLao(AscW(pTRg.Text.Chars(0))) Then
@@ -134,7 +134,7 @@ Public Class Form1
                         i = i + result.Length - 1
                         ' Re-read because the rewrite changed the text length. The stale value
                         ' would stop the loop early or run it past the end.
-                        lenGth = pshape.TextFrame.TextRange.Length
+                        length = pshape.TextFrame.TextRange.Length
                     End If
 
                     i = i + 1
@@ -154,8 +154,8 @@ Public Class Form1
                 For i = 1 To pshape.Table.Rows.Count
                     For k = 1 To pshape.Table.Columns.Count
                         index = 1
-                        lenGth = pshape.Table.Cell(i, k).Shape.TextFrame.TextRange.Length
-                        While index <= lenGth
+                        length = pshape.Table.Cell(i, k).Shape.TextFrame.TextRange.Length
+                        While index <= length
                             pTRg = pshape.Table.Cell(i, k).Shape.TextFrame.TextRange.Characters(index, 1)
                             If isLao(AscW(pTRg.Text.Chars(0))) Then
                                 isStylisted = True
@@ -167,7 +167,7 @@ Public Class Form1
                                 result = linebreak.lineBreaking(rtemp.Text)
                                 rtemp.Text = result
                                 index = index + result.Length - 1
-                                lenGth = pshape.Table.Cell(i, k).Shape.TextFrame.TextRange.Length
+                                length = pshape.Table.Cell(i, k).Shape.TextFrame.TextRange.Length
                             End If
                             index = index + 1
 
@@ -195,8 +195,8 @@ Public Class Form1
                         If pshape.Diagram.Type = Microsoft.Office.Core.MsoDiagramType.msoDiagramVenn Or pshape.Diagram.Type = Microsoft.Office.Core.MsoDiagramType.msoDiagramTarget Then
                             For k = 1 To pshape.Diagram.Nodes.Count
                                 index = 1
-                                lenGth = pshape.Diagram.Nodes(k).TextShape.TextFrame.TextRange.Length
-                                While index <= lenGth
+                                length = pshape.Diagram.Nodes(k).TextShape.TextFrame.TextRange.Length
+                                While index <= length
                                     pTRg = pshape.Diagram.Nodes(k).TextShape.TextFrame.TextRange.Characters(index, 1)
                                     If isLao(AscW(pTRg.Text.Chars(0))) Then
                                         isStylisted = True
@@ -208,7 +208,7 @@ Public Class Form1
                                         result = linebreak.lineBreaking(rtemp.Text)
                                         rtemp.Text = result
                                         index = index + result.Length - 1
-                                        lenGth = pshape.Diagram.Nodes(k).TextShape.TextFrame.TextRange.Length
+                                        length = pshape.Diagram.Nodes(k).TextShape.TextFrame.TextRange.Length
 
                                     End If
                                     index = index + 1
@@ -227,8 +227,8 @@ Public Class Form1
                         Else
                             For k = 1 To pshape.Diagram.Nodes.Count
                                 index = 1
-                                lenGth = pshape.Diagram.Nodes(k).Shape.TextFrame.TextRange.Length
-                                While index <= lenGth
+                                length = pshape.Diagram.Nodes(k).Shape.TextFrame.TextRange.Length
+                                While index <= length
                                     pTRg = pshape.Diagram.Nodes(k).Shape.TextFrame.TextRange.Characters(index, 1)
                                     If isLao(AscW(pTRg.Text.Chars(0))) Then
                                         isStylisted = True
@@ -239,7 +239,7 @@ Public Class Form1
                                         result = linebreak.lineBreaking(rtemp.Text)
                                         rtemp.Text = result
                                         index = index + result.Length - 1
-                                        lenGth = pshape.Diagram.Nodes(k).Shape.TextFrame.TextRange.Length
+                                        length = pshape.Diagram.Nodes(k).Shape.TextFrame.TextRange.Length
                                     End If
                                     index = index + 1
 
