@@ -121,12 +121,12 @@ Public Class Form1
                         isStylisted = True
                         j = SLength(pshape.TextFrame.TextRange, i)
 
-                        Dim rtemp As Microsoft.Office.Interop.PowerPoint.TextRange
-                        rtemp = pshape.TextFrame.TextRange.Characters(i, j)
+                        Dim runRange As Microsoft.Office.Interop.PowerPoint.TextRange
+                        runRange = pshape.TextFrame.TextRange.Characters(i, j)
                         ' Only the run found by SLength is rewritten, so neighbouring text with
                         ' other formatting is never passed in the same call.
-                        result = linebreak.lineBreaking(rtemp.Text)
-                        rtemp.Text = result
+                        result = linebreak.lineBreaking(runRange.Text)
+                        runRange.Text = result
 
                         ' lineBreaking may make the text longer, so the index jumps by the new
                         ' length rather than the old one. With the +1 below, it lands on the first
@@ -162,10 +162,10 @@ Public Class Form1
 
                                 j = SLength(pshape.Table.Cell(i, k).Shape.TextFrame.TextRange, index)
 
-                                Dim rtemp As Microsoft.Office.Interop.PowerPoint.TextRange
-                                rtemp = pshape.Table.Cell(i, k).Shape.TextFrame.TextRange.Characters(index, j)
-                                result = linebreak.lineBreaking(rtemp.Text)
-                                rtemp.Text = result
+                                Dim runRange As Microsoft.Office.Interop.PowerPoint.TextRange
+                                runRange = pshape.Table.Cell(i, k).Shape.TextFrame.TextRange.Characters(index, j)
+                                result = linebreak.lineBreaking(runRange.Text)
+                                runRange.Text = result
                                 index = index + result.Length - 1
                                 length = pshape.Table.Cell(i, k).Shape.TextFrame.TextRange.Length
                             End If
@@ -203,10 +203,10 @@ Public Class Form1
 
                                         j = SLength(pshape.Diagram.Nodes(k).TextShape.TextFrame.TextRange, index)
 
-                                        Dim rtemp As Microsoft.Office.Interop.PowerPoint.TextRange
-                                        rtemp = pshape.Diagram.Nodes(k).TextShape.TextFrame.TextRange.Characters(index, j)
-                                        result = linebreak.lineBreaking(rtemp.Text)
-                                        rtemp.Text = result
+                                        Dim runRange As Microsoft.Office.Interop.PowerPoint.TextRange
+                                        runRange = pshape.Diagram.Nodes(k).TextShape.TextFrame.TextRange.Characters(index, j)
+                                        result = linebreak.lineBreaking(runRange.Text)
+                                        runRange.Text = result
                                         index = index + result.Length - 1
                                         length = pshape.Diagram.Nodes(k).TextShape.TextFrame.TextRange.Length
 
@@ -234,10 +234,10 @@ Public Class Form1
                                         isStylisted = True
                                         j = SLength(pshape.Diagram.Nodes(k).Shape.TextFrame.TextRange, index)
 
-                                        Dim rtemp As Microsoft.Office.Interop.PowerPoint.TextRange
-                                        rtemp = pshape.Diagram.Nodes(k).Shape.TextFrame.TextRange.Characters(index, j)
-                                        result = linebreak.lineBreaking(rtemp.Text)
-                                        rtemp.Text = result
+                                        Dim runRange As Microsoft.Office.Interop.PowerPoint.TextRange
+                                        runRange = pshape.Diagram.Nodes(k).Shape.TextFrame.TextRange.Characters(index, j)
+                                        result = linebreak.lineBreaking(runRange.Text)
+                                        runRange.Text = result
                                         index = index + result.Length - 1
                                         length = pshape.Diagram.Nodes(k).Shape.TextFrame.TextRange.Length
                                     End If
