@@ -116,13 +116,13 @@ Partial Public Class KhmerPhrase
             Dim [cStr] As StStringRange
             Dim frindex As Integer
             Dim fnIndex As Integer
-            Dim shIndex As Integer
+            Dim enIndex As Integer
             Dim ch As Char
             Dim MyWdComment As Microsoft.Office.Interop.Word.Comment
             Dim MyWdShape As Microsoft.Office.Interop.Word.Shape
             Dim MyWdInLineShape As Microsoft.Office.Interop.Word.InlineShape
             Dim MyWdHyperLink As Microsoft.Office.Interop.Word.Hyperlink
-            Dim snSt As Integer
+            Dim lenDiff As Integer
 
 
             ' This runs before the bounds are captured, because inserting spaces around hyperlinks
@@ -276,18 +276,18 @@ Partial Public Class KhmerPhrase
                             If MyWdHyperLink.TextToDisplay.Length > 0 Then
                                 If Not IsNothing(Str.Text) Then
                                     ' Example: a collected phrase of 10 characters and display
-                                    ' text of 7 gives snSt = 3, which pushes the scan past the
+                                    ' text of 7 gives lenDiff = 3, which pushes the scan past the
                                     ' hyperlink by 3.
-                                    snSt = Math.Abs(Str.Text.Length - MyWdHyperLink.TextToDisplay.Length)
+                                    lenDiff = Math.Abs(Str.Text.Length - MyWdHyperLink.TextToDisplay.Length)
                                 Else
-                                    snSt = 0
+                                    lenDiff = 0
                                 End If
                                 ' The display text is kept before the handler may replace it, so
                                 ' the scan end below moves by the change in its length.
                                 Str.Text = MyWdHyperLink.TextToDisplay
                                 GetHyperlinkINRange(MyWdHyperLink, PType)
-                                MyRange.SetRange(MyWdHyperLink.Range.Start, MyWdHyperLink.Range.End + snSt)
-                                TRng.StartRange = MyWdHyperLink.Range.End + snSt
+                                MyRange.SetRange(MyWdHyperLink.Range.Start, MyWdHyperLink.Range.End + lenDiff)
+                                TRng.StartRange = MyWdHyperLink.Range.End + lenDiff
                                 TRng.Endrange = TRng.Endrange + (MyWdHyperLink.TextToDisplay.Length - Str.Text.Length)
                                 ' Any phrase collected before the hyperlink is dropped rather than
                                 ' reported.
@@ -324,8 +324,8 @@ Partial Public Class KhmerPhrase
                         OrgType <> "HEADERFOOTER") Then
                         If varwdoc.Endnotes.Count > 0 Then
                             If MyRange.Endnotes.Count > 0 Then
-                                For shIndex = 1 To MyRange.Endnotes.Count
-                                    GetKhmerPhrase(MyRange.Endnotes.Item(shIndex).Range, PType, "ENDNOTE")
+                                For enIndex = 1 To MyRange.Endnotes.Count
+                                    GetKhmerPhrase(MyRange.Endnotes.Item(enIndex).Range, PType, "ENDNOTE")
                                 Next
                             End If
                         End If
