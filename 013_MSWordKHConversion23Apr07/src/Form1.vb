@@ -12,8 +12,6 @@ Public Class Form1
 #End Region
     Private WithEvents objWord As KhmerPhrase
     Dim cc As New LaoConversion
-    Dim fs As String
-    Dim output As String
     <STAThread()> _
     Public Shared Sub Main()
         System.Windows.Forms.Application.Run(Form1)
@@ -273,10 +271,8 @@ Public Class Form1
     End Sub
     Public Function strconvert(ByVal str As String, ByVal fontname As String, ByVal fontgroup As Integer) As String
         Try
-            fs = str
             Application.DoEvents()
-            output = cc.Convert2Unicode(fs, fontgroup)
-            Return output
+            Return cc.Convert2Unicode(str, fontgroup)
         Catch ex As Exception
             Throw New Exception(ex.Message)
         End Try
