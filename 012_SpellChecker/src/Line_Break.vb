@@ -157,73 +157,73 @@ Public Class Line_Break
                 ' Example: bytes 129 then 14 give 129 + 14 * 256 = 3713. At end of stream ReadByte
                 ' returns -1, so a short file yields -1 + -1 * 256 = -257, which matches no
                 ' character.
-                Me.Mapping(0)(i) = CInt(fs.ReadByte + fs.ReadByte * 256)
+                Me.Mapping(0)(i) = fs.ReadByte + fs.ReadByte * 256
             Next
             For i = 0 To 3
                 fs.ReadByte()
             Next
             For i = 0 To 0
-                Me.Mapping(1)(i) = CInt(fs.ReadByte + fs.ReadByte * 256)
+                Me.Mapping(1)(i) = fs.ReadByte + fs.ReadByte * 256
             Next
             For i = 0 To 3
                 fs.ReadByte()
             Next
             For i = 0 To 28
-                Me.Mapping(2)(i) = CInt(fs.ReadByte + fs.ReadByte * 256)
+                Me.Mapping(2)(i) = fs.ReadByte + fs.ReadByte * 256
             Next
             For i = 0 To 3
                 fs.ReadByte()
             Next
             For i = 0 To 3
-                Me.Mapping(3)(i) = CInt(fs.ReadByte + fs.ReadByte * 256)
+                Me.Mapping(3)(i) = fs.ReadByte + fs.ReadByte * 256
             Next
             For i = 0 To 3
                 fs.ReadByte()
             Next
             For i = 0 To 1
-                Me.Mapping(4)(i) = CInt(fs.ReadByte + fs.ReadByte * 256)
+                Me.Mapping(4)(i) = fs.ReadByte + fs.ReadByte * 256
             Next
             For i = 0 To 3
                 fs.ReadByte()
             Next
             For i = 0 To 6
-                Me.Mapping(5)(i) = CInt(fs.ReadByte + fs.ReadByte * 256)
+                Me.Mapping(5)(i) = fs.ReadByte + fs.ReadByte * 256
             Next
             For i = 0 To 3
                 fs.ReadByte()
             Next
             For i = 0 To 3
-                Me.Mapping(6)(i) = CInt(fs.ReadByte + fs.ReadByte * 256)
-            Next
-            For i = 0 To 3
-                fs.ReadByte()
-            Next
-            For i = 0 To 2
-                Me.Mapping(7)(i) = CInt(fs.ReadByte + fs.ReadByte * 256)
+                Me.Mapping(6)(i) = fs.ReadByte + fs.ReadByte * 256
             Next
             For i = 0 To 3
                 fs.ReadByte()
             Next
             For i = 0 To 2
-                Me.Mapping(8)(i) = CInt(fs.ReadByte + fs.ReadByte * 256)
+                Me.Mapping(7)(i) = fs.ReadByte + fs.ReadByte * 256
+            Next
+            For i = 0 To 3
+                fs.ReadByte()
+            Next
+            For i = 0 To 2
+                Me.Mapping(8)(i) = fs.ReadByte + fs.ReadByte * 256
             Next
             For i = 0 To 3
                 fs.ReadByte()
             Next
             For i = 0 To 7
-                Me.Mapping(9)(i) = CInt(fs.ReadByte + fs.ReadByte * 256)
+                Me.Mapping(9)(i) = fs.ReadByte + fs.ReadByte * 256
             Next
             For i = 0 To 3
                 fs.ReadByte()
             Next
             For i = 0 To 5
-                Me.Mapping(10)(i) = CInt(fs.ReadByte + fs.ReadByte * 256)
+                Me.Mapping(10)(i) = fs.ReadByte + fs.ReadByte * 256
             Next
             For i = 0 To 3
                 fs.ReadByte()
             Next
             For i = 0 To 2
-                Me.Mapping(11)(i) = CInt(fs.ReadByte + fs.ReadByte * 256)
+                Me.Mapping(11)(i) = fs.ReadByte + fs.ReadByte * 256
             Next
             fs.Close()
             ' 1 means the file was found and read; 0 means it does not exist.
