@@ -1815,8 +1815,8 @@ Public Class Line_Break
     Private Sub writeFile()
         Dim i As Integer = 0
         Dim fs As IO.FileStream
-        Dim tempWord As Byte = 0
-        Dim scndWord As Byte = 0
+        Dim lowByte As Byte = 0
+        Dim highByte As Byte = 0
         fs = New IO.FileStream("c:\file.txt", IO.FileMode.Append, IO.FileAccess.Write)
         ' 255, 254 is written on every call, so each appended run starts with these two bytes.
         fs.WriteByte(255)
@@ -1824,12 +1824,12 @@ Public Class Line_Break
 
         For i = 0 To Me.input.Length - 3
             Try
-                tempWord = CByte(Me.input(i).u Mod 256)
-                scndWord = CByte(Me.input(i).u \ 256)
+                lowByte = CByte(Me.input(i).u Mod 256)
+                highByte = CByte(Me.input(i).u \ 256)
                 ' A zero character is skipped along with every following one outside the open
                 ' range 3713 to 3805. The first character inside that range is written in its
                 ' place.
-                If (tempWord = 0 And scndWord = 0) Then
+                If (lowByte = 0 And highByte = 0) Then
                     i += 1
                     While (Me.input(i).u <= 3713 Or Me.input(i).u >= 3805)
                         i += 1
@@ -1838,8 +1838,8 @@ Public Class Line_Break
                         End If
                     End While
                 End If
-                fs.WriteByte(tempWord)
-                fs.WriteByte(scndWord)
+                fs.WriteByte(lowByte)
+                fs.WriteByte(highByte)
                 ' A break is shown as a space (32, 0) after the character.
                 If (Me.input(i).b = 1) Then
                     fs.WriteByte(32)
