@@ -29,31 +29,31 @@ Public Class Line_Break
     Public Function lineBreaking(ByVal text As String) As String
         lineBreaking = ""
         ' One collLaoChar per UTF-16 unit of text.
-        Dim tempory(text.Length - 1) As collLaoChar
+        Dim chars(text.Length - 1) As collLaoChar
         Dim i, tem As Integer
         Dim tempword As String = ""
         Dim oldchar As Char
         Dim newchar As Char
-        For i = 0 To tempory.Length - 1
-            tempory(i) = New collLaoChar
+        For i = 0 To chars.Length - 1
+            chars(i) = New collLaoChar
         Next
         For i = 0 To text.Length - 1
-            tempory(i).u = Convert.ToInt32(text(i)) 'Convert String input to Laostring
+            chars(i).u = Convert.ToInt32(text(i)) 'Convert String input to Laostring
 
             ' When a Lao tone mark (U+0EC8 to U+0ECB) is directly followed by a vowel sign U+0EB4
             ' to U+0EB9 or U+0ECD, the two are swapped so the vowel comes first. The returned
             ' string contains the swapped order. No swap happens when the vowel is the last
             ' character of text.
-            If i > 0 AndAlso (tempory(i - 1).u = 3784 Or tempory(i - 1).u = 3785 Or tempory(i - 1).u = 3786 Or tempory(i - 1).u = 3787) AndAlso i < text.Length - 1 Then
-                If tempory(i).u = 3764 Or tempory(i).u = 3765 Or tempory(i).u = 3766 Or tempory(i).u = 3767 Or tempory(i).u = 3768 Or tempory(i).u = 3769 Or tempory(i).u = 3789 Then
-                    tem = tempory(i - 1).u
-                    tempory(i - 1).u = tempory(i).u
-                    tempory(i).u = tem
+            If i > 0 AndAlso (chars(i - 1).u = 3784 Or chars(i - 1).u = 3785 Or chars(i - 1).u = 3786 Or chars(i - 1).u = 3787) AndAlso i < text.Length - 1 Then
+                If chars(i).u = 3764 Or chars(i).u = 3765 Or chars(i).u = 3766 Or chars(i).u = 3767 Or chars(i).u = 3768 Or chars(i).u = 3769 Or chars(i).u = 3789 Then
+                    tem = chars(i - 1).u
+                    chars(i - 1).u = chars(i).u
+                    chars(i).u = tem
                 End If
             End If
         Next
         ' controller fills only b and w; u values stay as set above.
-        Me.controller(tempory) 'Start LineBreaking
+        Me.controller(chars) 'Start LineBreaking
 
         tempword = "" 'Convert LaoChar to String including unvisible characters
         oldchar = Chr(0)
@@ -61,13 +61,13 @@ Public Class Line_Break
         ' Output is the text with U+200B (8203) inserted after a character, never after the last
         ' one. Example: a Lao character followed by a Latin letter gets a zero-width space between
         ' them even when b is 0.
-        For i = 0 To tempory.Length - 1
-            tempword &= Convert.ToChar(tempory(i).u)
-            If i < tempory.Length - 1 Then
-                If tempory(i).b <> 1 Then
+        For i = 0 To chars.Length - 1
+            tempword &= Convert.ToChar(chars(i).u)
+            If i < chars.Length - 1 Then
+                If chars(i).b <> 1 Then
                     ' U+0EAF and U+0EC6 get a zero-width space in front of them when the preceding
                     ' character has b other than 1; with b = 1 the branch below adds one.
-                    If (tempory(i + 1).u = 3759) Or (tempory(i + 1).u = 3782) Then
+                    If (chars(i + 1).u = 3759) Or (chars(i + 1).u = 3782) Then
                         tempword &= Convert.ToChar(8203)
 
                     End If
@@ -75,16 +75,16 @@ Public Class Line_Break
             End If
             ' A marked break is not doubled: no zero-width space is added if the current or the
             ' next character already is one.
-            If tempory(i).b = 1 And tempory(i).u <> 8203 And i < tempory.Length - 1 Then
-                If tempory(i + 1).u <> 8203 Then
+            If chars(i).b = 1 And chars(i).u <> 8203 And i < chars.Length - 1 Then
+                If chars(i + 1).u <> 8203 Then
                     tempword &= Convert.ToChar(8203)
                 End If
-            ElseIf i < tempory.Length - 1 And tempory(i).u <> 8203 Then
+            ElseIf i < chars.Length - 1 And chars(i).u <> 8203 Then
                 ' A change between Lao and other text gets a break even where the syllable rules
                 ' set none.
-                If Not Me.isLao(tempory(i).u) And Me.isLao(tempory(i + 1).u) Then
+                If Not Me.isLao(chars(i).u) And Me.isLao(chars(i + 1).u) Then
                     tempword &= Convert.ToChar(8203)
-                ElseIf Me.isLao(tempory(i).u) And Not Me.isLao(tempory(i + 1).u) Then
+                ElseIf Me.isLao(chars(i).u) And Not Me.isLao(chars(i + 1).u) Then
                     tempword &= Convert.ToChar(8203)
                 End If
             End If
