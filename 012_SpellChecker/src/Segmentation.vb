@@ -22,8 +22,8 @@ Public Class Segmentation
     Function segment(ByVal str As String) As Sentence
         Dim a, i, b, x, no As Integer, y As Double, strength As Double  'y and strength are double, for they represent like probability, weights. 
         ' Below any dicPos, so the first split is always taken as best so far.
-        Dim maxWeightLocation As Integer = -999999999
-        Dim maxWeightNumber As Integer = 0
+        Dim maxWeight As Integer = -999999999
+        Dim maxWeightIndex As Integer = 0
         Dim d, z As Double
         Dim sent() As Sentence
         Dim lw(), strLine(), s1() As String
@@ -50,15 +50,15 @@ Public Class Segmentation
 
         ' One bit per separator: 1 turns it into a word break, 0 joins its neighbours. E.g. 4
         ' pieces give 3-bit strings, and "010" makes the words AB and CD.
-        Dim d1 As ArrayList = Dec2Bin(strLine.Length - 1)
-        ReDim sent(d1.Count - 1)
+        Dim splits As ArrayList = Dec2Bin(strLine.Length - 1)
+        ReDim sent(splits.Count - 1)
 
         'Progressbar initialization
         x = 0
         y = 0
         z = 0
         form.PBar.Value = 0
-        form.PBar.Maximum = d1.Count
+        form.PBar.Maximum = splits.Count
         form.Label3.Text = "Segmenting: Please Wait"
 
         searchValue = -1
@@ -67,13 +67,13 @@ Public Class Segmentation
         a = 0
 
 
-        For index As Integer = 0 To d1.Count - 1
+        For index As Integer = 0 To splits.Count - 1
             x = 0
             no = 0
             ' Fresh copy each pass, since separators in c are overwritten with spaces below.
             c = str1.ToCharArray
 
-            searchValue = d1(index).indexof("1")   'find the first position of '1'
+            searchValue = splits(index).indexof("1")   'find the first position of '1'
             While searchValue <> -1
 
                 ' Steps no over searchValue - x + 1 more separators, so it lands on separator
@@ -84,7 +84,7 @@ Public Class Segmentation
                 c(no) = " "
 
                 x = searchValue + 1
-                searchValue = d1(index).IndexOf("1", x)
+                searchValue = splits(index).IndexOf("1", x)
 
             End While
 
@@ -116,9 +116,9 @@ Public Class Segmentation
             End If
 
             ' Strict comparison keeps the earliest of equally scored splits.
-            If sent(index).dicPos > maxWeightLocation Then
-                maxWeightLocation = sent(index).dicPos
-                maxWeightNumber = index
+            If sent(index).dicPos > maxWeight Then
+                maxWeight = sent(index).dicPos
+                maxWeightIndex = index
             End If
 
             form.PBar.Value = form.PBar.Value + 1
@@ -127,7 +127,7 @@ Public Class Segmentation
 
         Next
         form.Label3.Text = ""
-        Return sent(maxWeightNumber)
+        Return sent(maxWeightIndex)
 
     End Function
 
