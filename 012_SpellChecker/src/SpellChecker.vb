@@ -31,8 +31,8 @@ Public Class SpellChecker
         Dim ch As Char
         Dim letters() As Char
         Dim i, j, n, m As Integer
-        Dim x As ArrayList
-        x = New ArrayList()
+        Dim candidates As ArrayList
+        candidates = New ArrayList()
         suggestions.Clear()
         If word.Length < 1 Then Return False
         If wordlist.Contains(word) Then Return False
@@ -65,7 +65,7 @@ Public Class SpellChecker
                         bfs.Seek(bglist(lc.charNo(word.Chars(n)), lc.charNo(word.Chars(j + 1))).offset * 4, SeekOrigin.Begin)
                         For i = 0 To bglist(lc.charNo(word.Chars(n)), lc.charNo(word.Chars(j + 1))).count - 1
                             n = wg.ReadInt32
-                            If Not x.Contains(n) Then x.Add(n)
+                            If Not candidates.Contains(n) Then candidates.Add(n)
                         Next
                     End If
                 End If
@@ -76,7 +76,7 @@ Public Class SpellChecker
                     ufs.Seek(Uglist(lc.charNo(word.Chars(j))).offset * 4, SeekOrigin.Begin)
                     For i = 0 To Uglist(lc.charNo(word.Chars(j))).count - 1
                         n = uwg.ReadInt32
-                        If Not x.Contains(n) Then x.Add(n)
+                        If Not candidates.Contains(n) Then candidates.Add(n)
                     Next
 
                 End If
@@ -84,17 +84,17 @@ Public Class SpellChecker
 
         End If
         m = 0
-        ' x holds word-list indices with duplicates removed. Each one is bucketed by its distance
-        ' from the word.
-        For i = 0 To x.Count - 1
-            n = editDistance(word, wordlist(x.Item(i)))
+        ' candidates holds word-list indices with duplicates removed. Each one is bucketed by its
+        ' distance from the word.
+        For i = 0 To candidates.Count - 1
+            n = editDistance(word, wordlist(candidates.Item(i)))
             ' Distances of 10 or more are dropped because dis only has slots 0 to 10.
             If n < 10 AndAlso n > -1 Then
                 If Not dis(n) Is Nothing Then
-                    dis(n).Add(x.Item(i))
+                    dis(n).Add(candidates.Item(i))
                 Else
                     dis(n) = New ArrayList
-                    dis(n).Add(x.Item(i))
+                    dis(n).Add(candidates.Item(i))
                 End If
             End If
         Next
