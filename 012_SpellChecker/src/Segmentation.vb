@@ -176,7 +176,7 @@ Public Class Segmentation
         Dim c(SYL.Length) As String
         Dim s() As String
         Dim temps As String
-        Dim tempi, tempj As Integer
+        Dim first, second As Integer
 
         ' The last two lines of result.txt are not counted.
         For x As Integer = 0 To result.Length - 3
@@ -191,12 +191,12 @@ Public Class Segmentation
                 If s(y + 1) <> "" AndAlso isLao(AscW(s(y + 1)(0))) = False Then
                     s(y + 1) = "punc"
                 End If
-                tempi = Array.IndexOf(SYL, s(y))
-                tempj = Array.IndexOf(SYL, s(y + 1))
+                first = Array.IndexOf(SYL, s(y))
+                second = Array.IndexOf(SYL, s(y + 1))
                 ' Pairs with a syllable missing from UniqueSyllables.txt are skipped and left out
                 ' of grand.
-                If tempi = -1 Or tempj = -1 Then Continue For
-                count(tempi, tempj) = count(tempi, tempj) + 1
+                If first = -1 Or second = -1 Then Continue For
+                count(first, second) = count(first, second) + 1
                 grand = grand + 1
             Next
 
@@ -261,21 +261,21 @@ Public Class Segmentation
             addHash(s)
         End If
 
-        Dim temps(hash.Count) As String
-        Dim tempi(hash.Count) As Integer
+        Dim keys(hash.Count) As String
+        Dim counts(hash.Count) As Integer
 
-        Dim tempw(hash.Count) As String
+        Dim lines(hash.Count) As String
 
-        hash.Keys.CopyTo(temps, 0)
-        ' Hashtable Keys and Values enumerate in the same order, so temps(x) pairs with tempi(x).
-        hash.Values.CopyTo(tempi, 0)
+        hash.Keys.CopyTo(keys, 0)
+        ' Hashtable Keys and Values enumerate in the same order, so keys(x) pairs with counts(x).
+        hash.Values.CopyTo(counts, 0)
 
         For x As Integer = 0 To hash.Count - 1
-            tempw(x) = temps(x) & "# " & tempi(x)
+            lines(x) = keys(x) & "# " & counts(x)
         Next
 
         System.IO.File.WriteAllLines("./SpellChkData/Syllables.txt", SYL)
-        System.IO.File.WriteAllLines("./SpellChkData/frequency.txt", tempw)
+        System.IO.File.WriteAllLines("./SpellChkData/frequency.txt", lines)
     End Sub
 
     Private Function Dec2Bin(ByVal n As Long) As ArrayList
