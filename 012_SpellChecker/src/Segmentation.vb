@@ -154,9 +154,7 @@ Public Class Segmentation
 
             For j As Integer = 0 To SYLL.Length - 1
                 ' One is added to every pair so no bigram count is zero, and so to the total.
-                Dim count As Integer = 1 + br.ReadInt32
-
-                bigram3(i, j) = count
+                bigram3(i, j) = 1 + br.ReadInt32
                 grandCount = grandCount + 1
             Next
 
@@ -175,13 +173,11 @@ Public Class Segmentation
         Dim count(SYL.Length, SYL.Length) As Integer
         Dim c(SYL.Length) As String
         Dim s() As String
-        Dim temps As String
         Dim first, second As Integer
 
         ' The last two lines of result.txt are not counted.
         For x As Integer = 0 To result.Length - 3
-            temps = result(x)
-            s = temps.Split(ChrW(8203)) 'ZeroWidthSpace
+            s = result(x).Split(ChrW(8203)) 'ZeroWidthSpace
             For y As Integer = 0 To s.Length - 2
                 ' Tokens not starting with a Lao character become "punc", counted only if
                 ' UniqueSyllables.txt lists "punc". An empty token stays empty, as in makeFrequency.
