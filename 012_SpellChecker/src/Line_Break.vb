@@ -1540,7 +1540,7 @@ Public Class Line_Break
     ''' winner is rerun with collBit 1 to write w.
     ''' </summary>
     Private Sub testConditions()
-        Dim ex As Integer
+        Dim winner As Integer
         Dim f0 As Integer = 0
         Dim k, lastx, oFlag As Integer      'Last character
         Dim i As Integer = 0
@@ -1548,12 +1548,12 @@ Public Class Line_Break
         lastx = 0
         oFlag = 0
         Dim cnt As Integer = 0
-        ex = 0
+        winner = 0
         ' list has two padding entries after the Lao characters, so Length - 2 is the number of
         ' real entries. The loop stops once a syllable start reaches it.
         While i < Me.list.Length - 2
             k = 0
-            ex = 0
+            winner = 0
             f0 = i
             oFlag = 0
             ' A condition leaves i one past the last element it took, so i - 1 is the index of the
@@ -1567,7 +1567,7 @@ Public Class Line_Break
                     ' condition set.
                     lastx = oFlag
                     oFlag = 0
-                    ex = 1
+                    winner = 1
                 End If
             End If
             i = f0
@@ -1577,7 +1577,7 @@ Public Class Line_Break
                     k = i - 1
                     lastx = oFlag
                     oFlag = 0
-                    ex = 2
+                    winner = 2
                 End If
             End If
             i = f0
@@ -1587,7 +1587,7 @@ Public Class Line_Break
                     k = i - 1
                     lastx = oFlag
                     oFlag = 0
-                    ex = 3
+                    winner = 3
                 End If
             End If
             i = f0
@@ -1597,7 +1597,7 @@ Public Class Line_Break
                     k = i - 1
                     lastx = oFlag
                     oFlag = 0
-                    ex = 4
+                    winner = 4
                 End If
             End If
             i = f0
@@ -1607,7 +1607,7 @@ Public Class Line_Break
                     k = i - 1
                     lastx = oFlag
                     oFlag = 0
-                    ex = 5
+                    winner = 5
                 End If
             End If
             i = f0
@@ -1617,7 +1617,7 @@ Public Class Line_Break
                     k = i - 1
                     lastx = oFlag
                     oFlag = 0
-                    ex = 6
+                    winner = 6
                 End If
             End If
             i = f0
@@ -1627,7 +1627,7 @@ Public Class Line_Break
                     k = i - 1
                     lastx = oFlag
                     oFlag = 0
-                    ex = 7
+                    winner = 7
                 End If
             End If
             i = f0
@@ -1637,7 +1637,7 @@ Public Class Line_Break
                     k = i - 1
                     lastx = oFlag
                     oFlag = 0
-                    ex = 8
+                    winner = 8
                 End If
             End If
             i = f0
@@ -1647,7 +1647,7 @@ Public Class Line_Break
                     k = i - 1
                     lastx = oFlag
                     oFlag = 0
-                    ex = 9
+                    winner = 9
                 End If
             End If
             i = f0
@@ -1657,7 +1657,7 @@ Public Class Line_Break
                     k = i - 1
                     lastx = oFlag
                     oFlag = 0
-                    ex = 10
+                    winner = 10
                 End If
             End If
             i = f0
@@ -1667,7 +1667,7 @@ Public Class Line_Break
                     k = i - 1
                     lastx = oFlag
                     oFlag = 0
-                    ex = 11
+                    winner = 11
                 End If
             End If
             i = f0
@@ -1677,7 +1677,7 @@ Public Class Line_Break
                     k = i - 1
                     lastx = oFlag
                     oFlag = 0
-                    ex = 12
+                    winner = 12
                 End If
             End If
             i = f0
@@ -1687,7 +1687,7 @@ Public Class Line_Break
                     k = i - 1
                     lastx = oFlag
                     oFlag = 0
-                    ex = 13
+                    winner = 13
                 End If
             End If
             i = f0
@@ -1697,7 +1697,7 @@ Public Class Line_Break
                     k = i - 1
                     lastx = oFlag
                     oFlag = 0
-                    ex = 14
+                    winner = 14
                 End If
             End If
             i = f0
@@ -1707,7 +1707,7 @@ Public Class Line_Break
                     k = i - 1
                     lastx = oFlag
                     oFlag = 0
-                    ex = 15
+                    winner = 15
                 End If
             End If
 
@@ -1750,43 +1750,43 @@ Public Class Line_Break
                 End If
                 ' i still equals f0 here, so the winning condition reruns over exactly the span it
                 ' measured, this time writing w.
-                If ex = 1 Then
+                If winner = 1 Then
                     conditionOne(i, oFlag, 1)
-                ElseIf ex = 2 Then
+                ElseIf winner = 2 Then
                     conditionTwo(i, oFlag, 1)
-                ElseIf ex = 3 Then
+                ElseIf winner = 3 Then
                     conditionThree(i, oFlag, 1)
-                ElseIf ex = 4 Then
+                ElseIf winner = 4 Then
                     conditionFour(i, oFlag, 1)
-                ElseIf ex = 5 Then
+                ElseIf winner = 5 Then
                     conditionFive(i, oFlag, 1)
-                ElseIf ex = 6 Then
+                ElseIf winner = 6 Then
                     conditionSix(i, oFlag, 1)
-                ElseIf ex = 7 Then
+                ElseIf winner = 7 Then
                     conditionSeven(i, oFlag, 1)
 
-                ElseIf ex = 8 Then
+                ElseIf winner = 8 Then
                     conditionEight(i, oFlag, 1)
 
-                ElseIf ex = 9 Then
+                ElseIf winner = 9 Then
                     conditionNine(i, oFlag, 1)
 
-                ElseIf ex = 10 Then
+                ElseIf winner = 10 Then
                     conditionTen(i, oFlag, 1)
 
-                ElseIf ex = 11 Then
+                ElseIf winner = 11 Then
                     conditionEleven(i, oFlag, 1)
 
-                ElseIf ex = 12 Then
+                ElseIf winner = 12 Then
                     conditionTwelve(i, oFlag, 1)
 
-                ElseIf ex = 13 Then
+                ElseIf winner = 13 Then
                     conditionThirteen(i, oFlag, 1)
 
-                ElseIf ex = 14 Then
+                ElseIf winner = 14 Then
                     conditionFourteen(i, oFlag, 1)
 
-                ElseIf ex = 15 Then
+                ElseIf winner = 15 Then
                     conditionFifteen(i, oFlag, 1)
                 End If
                 ' The next syllable starts right after the accepted one, and recovery state
