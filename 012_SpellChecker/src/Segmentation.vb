@@ -1,7 +1,7 @@
 Public Class Segmentation
     Public LB As Line_Break
     Private hash As New Hashtable
-    Private bigram3(,) As Integer
+    Private bigram(,) As Integer
     Private syllable As New ArrayList
     Private frequency As New ArrayList
     Private grandCount As Double
@@ -134,7 +134,7 @@ Public Class Segmentation
     Private Sub readBigram()
 
         Dim SYLL() As String = System.IO.File.ReadAllLines("./SpellChkData/frequencyu.txt")
-        ReDim bigram3(SYLL.Length - 1, SYLL.Length - 1)
+        ReDim bigram(SYLL.Length - 1, SYLL.Length - 1)
 
 
         ' Layout matches makeBigram: one Int32 total, then N×N Int32 counts row by row. N comes
@@ -154,7 +154,7 @@ Public Class Segmentation
 
             For j As Integer = 0 To SYLL.Length - 1
                 ' One is added to every pair so no bigram count is zero, and so to the total.
-                bigram3(i, j) = 1 + br.ReadInt32
+                bigram(i, j) = 1 + br.ReadInt32
                 grandCount = grandCount + 1
             Next
 
