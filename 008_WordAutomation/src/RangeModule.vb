@@ -146,9 +146,6 @@ NextColIteration:
 
         Try
 
-            Dim bln_Bold As Boolean
-            Dim bln_Italic As Boolean
-            Dim bln_Under As Boolean
             Dim intColor As Integer
 
             ' This reads the module-level arrconverted, not arr, so it is only valid while
@@ -222,8 +219,6 @@ NextColIteration:
         Dim cIdx As Integer
         Dim cLen As Integer
         Dim cOrigColor As Integer
-        Dim cOrigItalic As Integer
-        Dim cOrigUnderline As Integer
         Dim cOrigStyle(5) As Microsoft.Office.Core.MsoTriState
 
         Dim FontName As String
