@@ -51,7 +51,7 @@ Module Component
 
     Public Sub Convert(ByRef pForm As Automation)
         If terminator Then Exit Sub
-        Dim j, i, intPC As Integer
+        Dim j, i As Integer
         Dim PowerPointShape As PowerPoint.Shape
         Dim percent As Double
         Dim increment As Double = 0
