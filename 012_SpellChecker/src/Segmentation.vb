@@ -20,13 +20,13 @@ Public Class Segmentation
     End Sub
 
     Function segment(ByVal str As String) As Sentence
-        Dim a, i, b, x, no As Integer, y As Double, strength As Double  'y and strength are double, for they represent like probability, weights. 
+        Dim a, i, x, no As Integer, y As Double  'y is double, for it represents like probability, weights. 
         ' Below any dicPos, so the first split is always taken as best so far.
         Dim maxWeight As Integer = -999999999
         Dim maxWeightIndex As Integer = 0
-        Dim d, z As Double
+        Dim z As Double
         Dim sent() As Sentence
-        Dim lw(), strLine(), s1() As String
+        Dim strLine(), s1() As String
         Dim c() As Char
         Dim word As String
         Dim searchValue As Integer
@@ -215,7 +215,7 @@ Public Class Segmentation
         ' written as empty lines.
         Dim SYL(result.Length * 150) As String
 
-        Dim c, position, p As Integer
+        Dim p As Integer
         Dim s As String = ""
         p = 0
         For x As Integer = 0 To result.Length - 3
@@ -277,7 +277,7 @@ Public Class Segmentation
     Private Function Dec2Bin(ByVal n As Long) As ArrayList
         Dim output As New ArrayList
         Dim t As String
-        Dim c, l, pre, bin, Counter As Integer
+        Dim c, l, bin, Counter As Integer
         t = ""
 
         ' All 2^n values are enumerated, so run time doubles with each extra separator.
