@@ -72,7 +72,7 @@ Module RangeModule
                                         End Try
 
                                         ' As the number of unicode letter(s) per one khmer letter may vary, 
-                                        ' the loop will need to incremented idx based upon this
+                                        ' the loop will need to increment i based upon this
                                         ' this new letter is a single letter, but may occupy more than one unicode
 
                                         i = i + arrconverted(0).Length - 1
